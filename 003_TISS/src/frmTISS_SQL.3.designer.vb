@@ -1,0 +1,4 @@
+Partial Class frmTISS_SQL
+    Inherits System.Windows.Forms.Form
+
+End Class
