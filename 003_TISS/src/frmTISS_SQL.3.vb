@@ -6,7 +6,7 @@ Partial Public Class frmTISS_SQL
     Private Sub btnAbrirPastaXML_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbrirPastaXML.Click
         Try
             Cursor = Cursors.WaitCursor
-            System.Diagnostics.Process.Start(Application.StartupPath + " \XML\")
+            System.Diagnostics.Process.Start(Application.StartupPath + "\XML\")
             Cursor = Cursors.Default
         Catch ex As Exception
             ' The reset in the Try block is skipped when an exception is thrown, so the cursor is

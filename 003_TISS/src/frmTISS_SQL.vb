@@ -652,7 +652,7 @@ Partial Public Class frmTISS_SQL
             If File.Exists(txtPathXML.Text) = False Then
                 ' File.Create needs the XML folder under the startup path to exist already.
                 Using fs As FileStream = File.Create(txtPathXML.Text)
-                    Dim info As Byte() = New UTF8Encoding(True).GetBytes(txtXML.Text)
+                    Dim info As Byte() = Encoding.GetEncoding("iso-8859-1").GetBytes(txtXML.Text)
                     fs.Write(info, 0, info.Length)
                 End Using
             End If
