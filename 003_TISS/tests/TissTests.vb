@@ -84,6 +84,11 @@ Public Class TissTests
     Private Function GerarConsultas() As XDocument
         Filtrar("guiaConsulta", "Consulta em consultório")
         frm.btnPesquisar.PerformClick()
+        Return LerXml()
+    End Function
+
+    ''' <summary>The XML file written, read in the ISO-8859-1 that it declares.</summary>
+    Private Function LerXml() As XDocument
         Return XDocument.Parse(Encoding.GetEncoding("iso-8859-1").GetString(File.ReadAllBytes(frm.txtPathXML.Text)))
     End Function
 
@@ -177,7 +182,7 @@ Public Class TissTests
         Filtrar("guiaSP-SADT", "Eletrocardiograma")
         frm.chkPessoaJuridica.Checked = True
         frm.btnPesquisar.PerformClick()
-        Dim xml As XDocument = XDocument.Parse(Encoding.GetEncoding("iso-8859-1").GetString(File.ReadAllBytes(frm.txtPathXML.Text)))
+        Dim xml As XDocument = LerXml()
         Assert.EndsWith("_" & HashDosValores(xml) & ".xml", frm.txtPathXML.Text)
         Assert.Equal("3", frm.txtTotalContas.Text)
         Dim guias = xml.Descendants().Where(Function(e) e.Name.LocalName = "guiaSP-SADT").ToList()
@@ -340,7 +345,7 @@ Public Class TissTests
             frm.cbMedicoEspecifico.SelectedValue = 2L
             frm.chkPessoaJuridica.Checked = True
             frm.btnPesquisar.PerformClick()
-            Dim xml As XDocument = XDocument.Parse(Encoding.GetEncoding("iso-8859-1").GetString(File.ReadAllBytes(frm.txtPathXML.Text)))
+            Dim xml As XDocument = LerXml()
             Dim executantes = xml.Descendants().Where(Function(e) e.Name.LocalName = "contratadoExecutante").ToList()
             Assert.Equal(CInt(frm.txtTotalContas.Text) - If(tipo = "guiaSP-SADT", 1, 0), executantes.Count)
             Assert.All(executantes, Sub(e) Assert.Equal("Clínica Lima S/S", Valores(New XDocument(e), "nomeContratado").Single()))
