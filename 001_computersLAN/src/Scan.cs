@@ -14,7 +14,7 @@ namespace computersLAN
             string info = string.Empty;
             SetControlPropertyValue(pgb, "Maximum", 254);
             SetControlPropertyValue(pgb, "Value", 0);
-            msg.Text = "Aguarde...";
+            SetControlPropertyValue(msg, "Text", "Aguarde...");
             // Host numbers run from 1 to 254, matching the progress maximum, so the .0 and .255
             // addresses are never pinged.
             for (int i = 1; i < 255; i++)
@@ -29,8 +29,8 @@ namespace computersLAN
                     // 254 × 0.9 ≈ 229 seconds.
                     r = p.Send(subnet+ip, 900);
 
-                    msg.Text = "Aguarde..." + Environment.NewLine + "Scanning: "
-                        + subnet + ip;
+                    SetControlPropertyValue(msg, "Text", "Aguarde..." + Environment.NewLine + "Scanning: "
+                        + subnet + ip);
                     if (r.Status == IPStatus.Success)
                     {
                         // A host that answers but whose name lookup throws is left out of the
@@ -41,7 +41,7 @@ namespace computersLAN
                             IPAddress HostIP = IPAddress.Parse(subnet + ip);
                             IPHostEntry HostName = Dns.GetHostEntry(HostIP);
 
-                            lstv.Items.Add(new ListViewItem(new string[] { HostIP.ToString(), HostName.HostName.ToString().ToUpper() }));
+                            lstv.Invoke(new Action(() => lstv.Items.Add(new ListViewItem(new string[] { HostIP.ToString(), HostName.HostName.ToString().ToUpper() }))));
                            
 
                         }
@@ -53,7 +53,7 @@ namespace computersLAN
                     }
 
             }
-            msg.Text = "Concluído!";
+            SetControlPropertyValue(msg, "Text", "Concluído!");
             SetControlPropertyValue(pgb, "Value", 0);
         }
         private void SetControlPropertyValue(Control oControl, string propName, object propValue)
