@@ -22,12 +22,12 @@ namespace computersLAN
                 string ip = "."+i.ToString();
                
                                                    
-                    Ping p = new Ping();
                     PingReply r;
                   
                     // Each call blocks for up to 900 ms, so a range with no replies takes about
                     // 254 × 0.9 ≈ 229 seconds.
-                    r = p.Send(subnet+ip, 900);
+                    using (Ping p = new Ping())
+                        r = p.Send(subnet+ip, 900);
 
                     SetControlPropertyValue(msg, "Text", "Aguarde..." + Environment.NewLine + "Scanning: "
                         + subnet + ip);
@@ -46,11 +46,8 @@ namespace computersLAN
 
                         }
                         catch { }
-                        finally
-                        {
-                            SetControlPropertyValue(pgb, "Value", i);
-                        }
                     }
+                    SetControlPropertyValue(pgb, "Value", i);
 
             }
             SetControlPropertyValue(msg, "Text", "Concluído!");
