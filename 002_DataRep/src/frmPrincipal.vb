@@ -72,24 +72,27 @@ Public Class frmPrincipal
             Directory.CreateDirectory(directoryBackup)
 
             '' executar cópia
-            Dim fs As New FileStream(Application.StartupPath & "\" & fileName, FileMode.Open)
-            Dim wfs As New FileStream(directoryBackup & "\" & fileName, FileMode.Create)
-            Dim wlg As Long, bty As Integer, buf(1024) As Byte
+            Using fs As New FileStream(Application.StartupPath & "\" & fileName, FileMode.Open)
+                Using wfs As New FileStream(directoryBackup & "\" & fileName, FileMode.Create)
+                    Dim wlg As Long, bty As Integer, buf(1024) As Byte
 
-            wlg = fs.Length - 1
-            Do While fs.Position < wlg
-                bty = fs.Read(buf, 0, 1024)
-                wfs.Write(buf, 0, bty)
-                ' Position is divided by wlg as a Double, and the result is rounded into the
-                ' Integer Value against the default Maximum of 100. For a 10,000-byte file, wlg is
-                ' 9,999; after the first 1,024-byte read this gives 10.24, shown as 10.
-                pgbCopiarBancoDados.Value = (fs.Position / wlg) * 100
-                Application.DoEvents()
-            Loop
+                    wlg = fs.Length
+                    Do While fs.Position < wlg
+                        bty = fs.Read(buf, 0, 1024)
+                        wfs.Write(buf, 0, bty)
+                        ' Position is divided by wlg as a Double, and the result is rounded into
+                        ' the Integer Value against the default Maximum of 100. For a 10,000-byte
+                        ' file, wlg is 10,000; after the first 1,024-byte read this gives 10.24,
+                        ' shown as 10.
+                        pgbCopiarBancoDados.Value = (fs.Position / wlg) * 100
+                        Application.DoEvents()
+                    Loop
 
-            wfs.Flush()
-            wfs.Close()
-            fs.Close()
+                    wfs.Flush()
+                    wfs.Close()
+                    fs.Close()
+                End Using
+            End Using
             pgbCopiarBancoDados.Value = 0
 
             ' Each step disables itself and enables the next only on success. After a failure the
@@ -246,6 +249,11 @@ Public Class frmPrincipal
             Cursor.Current = Cursors.Default
             writeLogErro("Compactando banco de dados", ex.HResult & " - " & ex.Message)
             MessageBox.Show("Erro: " & ex.HResult & " - " & ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            ' A failure after the original was deleted puts the side copy back under its name.
+            If Not IO.File.Exists(Application.StartupPath & "\" & fileName) AndAlso IO.File.Exists(Application.StartupPath & "\BKPDTDC" & fileName) Then
+                IO.File.Move(Application.StartupPath & "\BKPDTDC" & fileName, Application.StartupPath & "\" & fileName)
+            End If
         End Try
     End Sub
 

@@ -91,6 +91,17 @@ Public Class DataRepTests
     End Sub
 
     <Fact>
+    Public Sub R3_AFailedCompactionPutsTheDatabaseBack()
+        Dim danificado() As Byte = Enumerable.Repeat(CByte(7), 5000).ToArray()
+        File.WriteAllBytes(Path.Combine(pasta, "Consult.mdb"), danificado)
+        CopiarECompactar()
+        Assert.StartsWith("ERROR: Erro: ", Assert.Single(dialogos.Messages))
+        Assert.Equal(danificado, File.ReadAllBytes(Path.Combine(pasta, "Consult.mdb")))
+        Assert.False(File.Exists(Path.Combine(pasta, "BKPDTDCConsult.mdb")))
+        Assert.False(frm.btnReindexarBancoDados.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub R4_ReindexRemovesTheRepeatsAndCreatesTheIndexes()
         CopiarECompactar()
         frm.btnReindexarBancoDados.PerformClick()
