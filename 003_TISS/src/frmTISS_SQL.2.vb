@@ -77,7 +77,7 @@ Partial Public Class frmTISS_SQL
         If rbEnviadosSim.Checked = True Then
             vSql = vSql & "And (Not ISNULL(v_Guia_ConsultaV30301.enviado)) "
         ElseIf rbEnviadosNao.Checked = True Then
-            vSql = vSql & "And (v_Guia_ConsultaV30301.enviado = null) "
+            vSql = vSql & "And (ISNULL(v_Guia_ConsultaV30301.enviado)) "
         End If
         ' Guides come out in the order of the date used for filtering, and that order also decides
         ' which row supplies the batch destination.
@@ -360,12 +360,12 @@ Partial Public Class frmTISS_SQL
                 If dr.HasRows Then
                     dr.Read()
                     If chkPessoaJuridica.Checked = True Then
-                        NomeContratadoPessoaFisica = dr("nomeContratadoJURIDICO")
-                        CnesPFisico = dr("CNESJURIDICO")
-                        nomeProfissional = dr("nomeProfissional")
-                        conselhoProfissional = dr("conselhoProfissional")
-                        numeroConselhoProfissional = dr("numeroConselhoProfissional")
-                        Select Case dr("UF")
+                        NomeContratadoPessoaFisica = dr("nomeContratadoJURIDICO").ToString
+                        CnesPFisico = dr("CNESJURIDICO").ToString
+                        nomeProfissional = dr("nomeProfissional").ToString
+                        conselhoProfissional = dr("conselhoProfissional").ToString
+                        numeroConselhoProfissional = dr("numeroConselhoProfissional").ToString
+                        Select Case dr("UF").ToString
                             Case "AC"
                                 UF = "12"
                             Case "AL"
@@ -425,7 +425,8 @@ Partial Public Class frmTISS_SQL
                             Case Else
                                 UF = "41"
                         End Select
-                        CBOS = dr("CBOS")
+                        CBOS = dr("CBOS").ToString
+                        dr.Close()
                         If cnn.State = ConnectionState.Closed Then
                             cnn.Open()
                         End If
@@ -449,12 +450,12 @@ Partial Public Class frmTISS_SQL
                         dsConsultaCodPrestador.Dispose()
                         cnn.Close()
                     Else
-                        NomeContratadoPessoaFisica = dr("nomeContratadoFISICO")
-                        CnesPFisico = dr("CNESFISICO")
-                        nomeProfissional = dr("nomeProfissional")
-                        conselhoProfissional = dr("conselhoProfissional")
-                        numeroConselhoProfissional = dr("numeroConselhoProfissional")
-                        Select Case dr("UF")
+                        NomeContratadoPessoaFisica = dr("nomeContratadoFISICO").ToString
+                        CnesPFisico = dr("CNESFISICO").ToString
+                        nomeProfissional = dr("nomeProfissional").ToString
+                        conselhoProfissional = dr("conselhoProfissional").ToString
+                        numeroConselhoProfissional = dr("numeroConselhoProfissional").ToString
+                        Select Case dr("UF").ToString
                             Case "AC"
                                 UF = "12"
                             Case "AL"
@@ -514,7 +515,8 @@ Partial Public Class frmTISS_SQL
                             Case Else
                                 UF = "41"
                         End Select
-                        CBOS = dr("CBOS")
+                        CBOS = dr("CBOS").ToString
+                        dr.Close()
                         If cnn.State = ConnectionState.Closed Then
                             cnn.Open()
                         End If
@@ -547,7 +549,8 @@ Partial Public Class frmTISS_SQL
                     tagPrestador = String.Empty
                     codPrestador = String.Empty
                 End If
-                ' The reader and command are released once per record, after whichever branch ran.
+                ' The reader and command are released once per record, after whichever branch ran;
+                ' once the doctor is read, the reader is closed before the provider-code query.
                 dr.Close()
                 cmd.Dispose()
             End If
@@ -574,7 +577,7 @@ Partial Public Class frmTISS_SQL
             _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("numeroCarteira").ToString.Trim
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:atendimentoRN>" & String.Empty & Row.Item("atendimentoRN").ToString.Trim & "</ans:atendimentoRN>"
             _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("atendimentoRN").ToString.Trim
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeBeneficiario>" & String.Empty & Row.Item("nomeBeneficiario").ToString.Trim & "</ans:nomeBeneficiario>"
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeBeneficiario>" & String.Empty & System.Security.SecurityElement.Escape(Row.Item("nomeBeneficiario").ToString.Trim) & "</ans:nomeBeneficiario>"
             _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("nomeBeneficiario").ToString.Trim
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:numeroCNS>" & String.Empty & Row.Item("numeroCNS").ToString.Trim & "</ans:numeroCNS>"
             _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("numeroCNS").ToString.Trim
@@ -584,13 +587,13 @@ Partial Public Class frmTISS_SQL
             ' code value goes into the hash.
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:" & tagPrestador & ">" & codPrestador & "</ans:" & tagPrestador & ">"
             _tipoTransacao = _tipoTransacao & codPrestador
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeContratado>" & NomeContratadoPessoaFisica & "</ans:nomeContratado>"
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeContratado>" & System.Security.SecurityElement.Escape(NomeContratadoPessoaFisica) & "</ans:nomeContratado>"
             _tipoTransacao = _tipoTransacao & NomeContratadoPessoaFisica
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:CNES>" & CnesPFisico & "</ans:CNES>"
             _tipoTransacao = _tipoTransacao & CnesPFisico
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    </ans:contratadoExecutante>"
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:profissionalExecutante>"
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeProfissional>" & nomeProfissional & "</ans:nomeProfissional>"
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeProfissional>" & System.Security.SecurityElement.Escape(nomeProfissional) & "</ans:nomeProfissional>"
             _tipoTransacao = _tipoTransacao & nomeProfissional
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:conselhoProfissional>" & conselhoProfissional & "</ans:conselhoProfissional>"
             _tipoTransacao = _tipoTransacao & conselhoProfissional

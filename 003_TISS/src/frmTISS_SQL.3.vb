@@ -107,7 +107,7 @@ Partial Public Class frmTISS_SQL
             Cursor = Cursors.Default
 
         Catch ex As Exception
-            System.Windows.Forms.Cursor.Current = Cursors.Default
+            Cursor = Cursors.Default
             MessageBox.Show("Erro: " & ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
@@ -356,33 +356,38 @@ Partial Public Class frmTISS_SQL
         Dim daLote As OleDb.OleDbDataAdapter
         Dim dsLote As New DataSet
 
-        Cursor = Cursors.WaitCursor
+        Try
+            Cursor = Cursors.WaitCursor
 
-        If cnnTISS.State = ConnectionState.Closed Then cnnTISS.Open()
+            If cnnTISS.State = ConnectionState.Closed Then cnnTISS.Open()
 
-        ' The next batch number is read from the TISS table. Nothing is stored here, so it becomes
-        ' used only once a file is saved with it.
-        vSql = "SELECT (MAX(lote) + 1) AS NLote FROM TISS"
+            ' The next batch number is read from the TISS table. Nothing is stored here, so it
+            ' becomes used only once a file is saved with it.
+            vSql = "SELECT (MAX(lote) + 1) AS NLote FROM TISS"
 
-        daLote = New OleDb.OleDbDataAdapter(vSql, cnnTISS)
-        dsLote.EnforceConstraints = False
-        daLote.Fill(dsLote)
+            daLote = New OleDb.OleDbDataAdapter(vSql, cnnTISS)
+            dsLote.EnforceConstraints = False
+            daLote.Fill(dsLote)
 
-        ' MAX(lote) is NULL while the TISS table has no rows, so the value reads as an empty
-        ' string and numbering starts at 1. Otherwise it is the highest stored lote plus one, e.g.
-        ' 41 gives 42.
-        If String.Empty & dsLote.Tables(0).Rows(0).Item("NLote").ToString = String.Empty Then
-            txtNLote.Text = "1"
-        Else
-            txtNLote.Text = dsLote.Tables(0).Rows(0).Item("NLote").ToString
-        End If
+            ' MAX(lote) is NULL while the TISS table has no rows, so the value reads as an empty
+            ' string and numbering starts at 1. Otherwise it is the highest stored lote plus one,
+            ' e.g. 41 gives 42.
+            If String.Empty & dsLote.Tables(0).Rows(0).Item("NLote").ToString = String.Empty Then
+                txtNLote.Text = "1"
+            Else
+                txtNLote.Text = dsLote.Tables(0).Rows(0).Item("NLote").ToString
+            End If
 
-        dsLote.Dispose()
-        daLote.Dispose()
+            dsLote.Dispose()
+            daLote.Dispose()
 
-        If cnnTISS.State = ConnectionState.Closed Then cnnTISS.Close()
+            If cnnTISS.State = ConnectionState.Open Then cnnTISS.Close()
 
-        Cursor = Cursors.Default
+            Cursor = Cursors.Default
+        Catch ex As Exception
+            Cursor = Cursors.Default
+            MessageBox.Show("Erro: " + ex.Message, "ERRO", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
 
     End Sub
 
@@ -395,12 +400,13 @@ Partial Public Class frmTISS_SQL
             ' saved.
             If File.Exists(txtPathXML.Text.Replace(".xml", ".zip")) Then File.Delete(txtPathXML.Text.Replace(".xml", ".zip"))
 
-            Dim zFile As New Ionic.Zip.ZipFile
-            ' An empty directory name stores the XML at the root of the archive instead of under
-            ' its full folder path.
-            zFile.AddFile(txtPathXML.Text, String.Empty)
-            zFile.Save(txtPathXML.Text.Replace(".xml", ".zip"))
-            zFile.Dispose()
+            Using zFile As New Ionic.Zip.ZipFile
+                ' An empty directory name stores the XML at the root of the archive instead of
+                ' under its full folder path.
+                zFile.AddFile(txtPathXML.Text, String.Empty)
+                zFile.Save(txtPathXML.Text.Replace(".xml", ".zip"))
+                zFile.Dispose()
+            End Using
 
             Cursor = Cursors.Default
 

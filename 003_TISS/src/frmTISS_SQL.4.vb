@@ -169,10 +169,10 @@ Partial Public Class frmTISS_SQL
                 End If
 
                 If rbEnviadosSim.Checked = True Then
-                    vSql = vSql & "AND (NOT v_Guia_ConsultaV30301.enviado = null) "
+                    vSql = vSql & "AND (NOT v_Guia_ConsultaV30301.enviado IS NULL))"
                 ElseIf rbEnviadosNao.Checked = True Then
                     ' The second parenthesis closes the subquery opened in the UPDATE.
-                    vSql = vSql & "AND (v_Guia_ConsultaV30301.enviado = null))"
+                    vSql = vSql & "AND (v_Guia_ConsultaV30301.enviado IS NULL))"
                 Else
                     ' Closes the subquery opened in the UPDATE.
                     vSql = vSql & ")"
@@ -228,9 +228,9 @@ Partial Public Class frmTISS_SQL
                 End If
 
                 If rbEnviadosSim.Checked = True Then
-                    vSql = vSql & "AND (NOT v_Guia_SPSADTV30301.enviado = null) "
+                    vSql = vSql & "AND (NOT v_Guia_SPSADTV30301.enviado IS NULL))"
                 ElseIf rbEnviadosNao.Checked = True Then
-                    vSql = vSql & "AND (v_Guia_SPSADTV30301.enviado = null))"
+                    vSql = vSql & "AND (v_Guia_SPSADTV30301.enviado IS NULL))"
                 Else
                     vSql = vSql & ")"
                 End If

@@ -104,9 +104,9 @@ Partial Public Class frmTISS_SQL
 
         'Verifica a escolha do enviado
         If Me.rbEnviadosSim.Checked = True Then
-            vSql &= "AND (NOT v_Guia_SPSADTV30301.enviado = null) "
+            vSql &= "AND (NOT v_Guia_SPSADTV30301.enviado IS NULL) "
         ElseIf Me.rbEnviadosNao.Checked = True Then
-            vSql &= "AND (v_Guia_SPSADTV30301.enviado = null) "
+            vSql &= "AND (v_Guia_SPSADTV30301.enviado IS NULL) "
         End If
 
         'Adiciona clausula de ordenação
@@ -359,8 +359,9 @@ Partial Public Class frmTISS_SQL
                     If vDTR_Prestador.HasRows = True Then
                         vDTR_Prestador.Read()
                         If chkPessoaJuridica.Checked = True Then
-                            vNomeContratado = vDTR_Prestador.Item("nomeContratadoJURIDICO")
-                            vCNES = vDTR_Prestador.Item("CNESJURIDICO")
+                            vNomeContratado = vDTR_Prestador.Item("nomeContratadoJURIDICO").ToString
+                            vCNES = vDTR_Prestador.Item("CNESJURIDICO").ToString
+                            vDTR_Prestador.Close()
                             'Verifica o nome executante que vai constar no XML
                             'Pega o código do prestador da operaodra
                             If cnn.State = ConnectionState.Closed Then cnn.Open()
@@ -385,8 +386,9 @@ Partial Public Class frmTISS_SQL
                             v3DS.Dispose()
                             cnn.Close()
                         Else
-                            vNomeContratado = vDTR_Prestador.Item("nomeContratadoFISICO")
-                            vCNES = vDTR_Prestador.Item("CNESFISICO")
+                            vNomeContratado = vDTR_Prestador.Item("nomeContratadoFISICO").ToString
+                            vCNES = vDTR_Prestador.Item("CNESFISICO").ToString
+                            vDTR_Prestador.Close()
                             'Verifica o nome executante que vai constar no XML
                             'Pega o código do prestador da operaodra
                             If cnn.State = ConnectionState.Closed Then cnn.Open()
@@ -419,7 +421,7 @@ Partial Public Class frmTISS_SQL
                         strCODIGOEXECUTANTE = String.Empty
                     End If
                     ' The reader is closed on both the found and not-found paths before the next
-                    ' guide.
+                    ' guide; once the doctor is read, before the provider-code query.
                     vDTR_Prestador.Close()
                     vCMD_Prestador.Dispose()
                 End If
@@ -440,10 +442,12 @@ Partial Public Class frmTISS_SQL
                     strXML = strXML & Environment.NewLine & "                        <ans:numeroGuiaOperadora>" & String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim & "</ans:numeroGuiaOperadora>"
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim
                 End If
-                ' A null date reaches Convert.ToDateTime as an empty string, which it rejects with
-                ' an exception. Non-empty text is parsed with the current culture.
-                strXML = strXML & Environment.NewLine & "                        <ans:dataAutorizacao>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataAutorizacao>"
-                strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString).ToString("yyyy-MM-dd")
+                ' A guide with no authorization date is written without that element. The date
+                ' text is parsed with the current culture.
+                If myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString.Trim <> String.Empty Then
+                    strXML = strXML & Environment.NewLine & "                        <ans:dataAutorizacao>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataAutorizacao>"
+                    strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString).ToString("yyyy-MM-dd")
+                End If
                 If String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim <> String.Empty Then
                     strXML = strXML & Environment.NewLine & "                        <ans:senha>" & String.Empty & myDS.Tables(0).Rows(x).Item("senha").ToString.Trim & "</ans:senha>"
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("senha").ToString.Trim
@@ -456,7 +460,7 @@ Partial Public Class frmTISS_SQL
                 strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("numeroCarteira").ToString.Trim
                 strXML = strXML & Environment.NewLine & "                        <ans:atendimentoRN>" & String.Empty & myDS.Tables(0).Rows(x).Item("atendimentoRN").ToString.Trim & "</ans:atendimentoRN>"
                 strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("atendimentoRN").ToString.Trim
-                strXML = strXML & Environment.NewLine & "                        <ans:nomeBeneficiario>" & String.Empty & myDS.Tables(0).Rows(x).Item("nomeBeneficiario").ToString.Trim & "</ans:nomeBeneficiario>"
+                strXML = strXML & Environment.NewLine & "                        <ans:nomeBeneficiario>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeBeneficiario").ToString.Trim) & "</ans:nomeBeneficiario>"
                 strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("nomeBeneficiario").ToString.Trim
                 strXML = strXML & Environment.NewLine & "                        <ans:numeroCNS>" & String.Empty & myDS.Tables(0).Rows(x).Item("numeroCNS").ToString.Trim & "</ans:numeroCNS>"
                 strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("numeroCNS").ToString.Trim
@@ -468,16 +472,16 @@ Partial Public Class frmTISS_SQL
                 strHash = strHash & String.Empty & strCODIGOSOLICITANTE
 
                 If chkPessoaJuridica.Checked = True Then
-                    strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & String.Empty & myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteJURIDICO").ToString.Trim & "</ans:nomeContratado>"
+                    strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteJURIDICO").ToString.Trim) & "</ans:nomeContratado>"
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteJURIDICO").ToString.Trim
                 Else
-                    strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & String.Empty & myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteFISICO").ToString.Trim & "</ans:nomeContratado>"
+                    strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteFISICO").ToString.Trim) & "</ans:nomeContratado>"
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteFISICO").ToString.Trim
                 End If
 
                 strXML = strXML & Environment.NewLine & "                        </ans:contratadoSolicitante>"
                 strXML = strXML & Environment.NewLine & "                        <ans:profissionalSolicitante>"
-                strXML = strXML & Environment.NewLine & "                            <ans:nomeProfissional>" & String.Empty & myDS.Tables(0).Rows(x).Item("nomeProfissionalSOLICITANTE").ToString.Trim & "</ans:nomeProfissional>"
+                strXML = strXML & Environment.NewLine & "                            <ans:nomeProfissional>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeProfissionalSOLICITANTE").ToString.Trim) & "</ans:nomeProfissional>"
                 strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("nomeProfissionalSOLICITANTE").ToString.Trim
                 strXML = strXML & Environment.NewLine & "                            <ans:conselhoProfissional>" & String.Empty & myDS.Tables(0).Rows(x).Item("conselhoProfissionalSOLICITANTE").ToString.Trim & "</ans:conselhoProfissional>"
                 strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("conselhoProfissionalSOLICITANTE").ToString.Trim
@@ -510,7 +514,7 @@ Partial Public Class frmTISS_SQL
                 strXML = strXML & Environment.NewLine & "                        <ans:contratadoExecutante>"
                 strXML = strXML & Environment.NewLine & "                            <ans:" & strTAGEXECUTANTE & ">" & strCODIGOEXECUTANTE & "</ans:" & strTAGEXECUTANTE & ">"
                 strHash = strHash & strCODIGOEXECUTANTE
-                strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & vNomeContratado & "</ans:nomeContratado>"
+                strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & System.Security.SecurityElement.Escape(vNomeContratado) & "</ans:nomeContratado>"
                 strHash = strHash & String.Empty & vNomeContratado
                 strXML = strXML & Environment.NewLine & "                        </ans:contratadoExecutante>"
                 strXML = strXML & Environment.NewLine & "                        <ans:CNES>" & vCNES & "</ans:CNES>"
@@ -529,7 +533,7 @@ Partial Public Class frmTISS_SQL
 
                 ' The total restarts for each guide. The guide-level fields above come from the
                 ' first row of the group. Each row of the group adds one procedimentoExecutado.
-                Dim vTotalProcedimento As Single = 0
+                Dim vTotalProcedimento As Decimal = 0
                 Dim controleNumeroGuia As Object = String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaPrestador").ToString.Trim
                 ' Every row sharing the starting numeroGuiaPrestador is consumed here. The check
                 ' at 517 ends the loop at the last row so Rows(x) is never read past the end.
@@ -556,7 +560,7 @@ Partial Public Class frmTISS_SQL
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("codigoTabela").ToString.Trim
                     strXML = strXML & Environment.NewLine & "                                <ans:codigoProcedimento>" & String.Empty & myDS.Tables(0).Rows(x).Item("codigoProcedimento").ToString.Trim & "</ans:codigoProcedimento>"
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("codigoProcedimento").ToString.Trim
-                    strXML = strXML & Environment.NewLine & "                                <ans:descricaoProcedimento>" & String.Empty & myDS.Tables(0).Rows(x).Item("descricaoProcedimento").ToString.Trim & "</ans:descricaoProcedimento>"
+                    strXML = strXML & Environment.NewLine & "                                <ans:descricaoProcedimento>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("descricaoProcedimento").ToString.Trim) & "</ans:descricaoProcedimento>"
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("descricaoProcedimento").ToString.Trim
                     strXML = strXML & Environment.NewLine & "                            </ans:procedimento>"
                     strXML = strXML & Environment.NewLine & "                            <ans:quantidadeExecutada>" & String.Empty & myDS.Tables(0).Rows(x).Item("quantidadeExecutada").ToString.Trim & "</ans:quantidadeExecutada>"

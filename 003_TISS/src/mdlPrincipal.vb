@@ -30,6 +30,8 @@ Module mdlPrincipal
         daProcedimentos.Dispose()
         cnn.Close()
         cnn.Dispose()
+        cnnTISS.Close()
+        cnnTISS.Dispose()
     End Sub
     Public Function GetMd5Hash(ByVal md5Hash As MD5, ByVal input As String) As String
 

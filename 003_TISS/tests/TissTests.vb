@@ -178,6 +178,8 @@ Public Class TissTests
 
     <Fact>
     Public Sub T5_GuiaSPSADTGroupsTheRowsIntoGuides()
+        ' Guide 1004 has no authorization date.
+        Consult("UPDATE Itens_recepcao SET data_Autorizacao = NULL WHERE registro = ?", 5)
         Abrir()
         Filtrar("guiaSP-SADT", "Eletrocardiograma")
         frm.chkPessoaJuridica.Checked = True
@@ -190,6 +192,7 @@ Public Class TissTests
         Assert.Equal({"240.00", "80.00"}, guias.Select(Function(g) Valores(New XDocument(g), "valorTotalGeral").Single()))
         Assert.Equal({2, 1}, guias.Select(Function(g) Valores(New XDocument(g), "procedimentoExecutado").Length))
         Assert.Equal("Clínica Almeida Ltda", Valores(xml, "nomeContratado").First())
+        Assert.Equal({"2026-12-03"}, Valores(xml, "dataAutorizacao"))
     End Sub
 
     <Fact>
@@ -259,6 +262,26 @@ Public Class TissTests
         Assert.True(frm.pnlDados.Enabled)
         Assert.False(frm.btnSalvarEnvio.Enabled)
         Assert.Equal("&Fechar", frm.btnFechar.Text)
+    End Sub
+
+    <Fact>
+    Public Sub T9_TheSentFilterPicksAndStampsTheUnsentOrTheSentItems()
+        ' Item 1 (guide 1001) and item 5 (guide 1004) were sent.
+        Consult("UPDATE Itens_recepcao SET enviado = ? WHERE registro IN (?, ?)", "2026-12-05", 1, 5)
+        Abrir()
+        Dim guias As New List(Of String)
+        For Each tipo As String In {"guiaConsulta", "guiaSP-SADT"}
+            For Each enviadas As RadioButton In {frm.rbEnviadosNao, frm.rbEnviadosSim}
+                Filtrar(tipo, If(tipo = "guiaConsulta", "Consulta em consultório", "Eletrocardiograma"))
+                enviadas.Checked = True
+                frm.btnPesquisar.PerformClick()
+                guias.Add(String.Join(",", Valores(LerXml(), "numeroGuiaPrestador")))
+                frm.btnSalvarEnvio.PerformClick()
+            Next
+        Next
+        Assert.Equal({"1002", "1001", "1003", "1004"}, guias)
+        Assert.Equal(4, dialogos.Messages.Where(Function(m) m = "Faturamento: Dados salvos com sucesso!").Count())
+        Assert.Equal({"1|2", "2|1", "3|3", "4|3", "5|4"}, Consult("SELECT registro || '|' || Lote_TISS FROM Itens_recepcao ORDER BY registro"))
     End Sub
 
     <Fact>
@@ -339,17 +362,38 @@ Public Class TissTests
     <Fact>
     Public Sub OneChosenDoctorSignsEveryGuide()
         Abrir()
+        For Each nome As String In {"Clínica Lima S/S", ""}
+            ' The second time, the doctor's legal-entity fields are empty.
+            If nome = "" Then Consult("UPDATE Medicos SET pessoaJ = NULL, cnesPj = NULL, crmUf = NULL, cbos = NULL WHERE contador = ?", 2)
+            For Each tipo As String In {"guiaConsulta", "guiaSP-SADT"}
+                Filtrar(tipo, "Consulta em consultório", "Eletrocardiograma")
+                frm.rbNomeEspecificado.Checked = True
+                frm.cbMedicoEspecifico.SelectedValue = 2L
+                frm.chkPessoaJuridica.Checked = True
+                frm.btnPesquisar.PerformClick()
+                Dim xml As XDocument = LerXml()
+                Dim executantes = xml.Descendants().Where(Function(e) e.Name.LocalName = "contratadoExecutante").ToList()
+                Assert.Equal(CInt(frm.txtTotalContas.Text) - If(tipo = "guiaSP-SADT", 1, 0), executantes.Count)
+                Assert.All(executantes, Sub(e) Assert.Equal(nome, Valores(New XDocument(e), "nomeContratado").Single()))
+                Assert.All(executantes, Sub(e) Assert.StartsWith("20000", e.Elements().First().Value))
+                frm.btnFechar.PerformClick()
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub NamesWithAnAmpersandAreWrittenAsXmlText()
+        Consult("UPDATE Medicos SET pessoaJ = ? WHERE contador = ?", "Almeida & Filhos Ltda", 1)
+        Consult("UPDATE Procedimentos SET nome = ? WHERE registro = ?", "Eletrocardiograma & laudo", 2)
+        Abrir()
         For Each tipo As String In {"guiaConsulta", "guiaSP-SADT"}
-            Filtrar(tipo, "Consulta em consultório", "Eletrocardiograma")
-            frm.rbNomeEspecificado.Checked = True
-            frm.cbMedicoEspecifico.SelectedValue = 2L
+            Filtrar(tipo, "Consulta em consultório", "Eletrocardiograma & laudo")
             frm.chkPessoaJuridica.Checked = True
             frm.btnPesquisar.PerformClick()
             Dim xml As XDocument = LerXml()
-            Dim executantes = xml.Descendants().Where(Function(e) e.Name.LocalName = "contratadoExecutante").ToList()
-            Assert.Equal(CInt(frm.txtTotalContas.Text) - If(tipo = "guiaSP-SADT", 1, 0), executantes.Count)
-            Assert.All(executantes, Sub(e) Assert.Equal("Clínica Lima S/S", Valores(New XDocument(e), "nomeContratado").Single()))
-            Assert.All(executantes, Sub(e) Assert.StartsWith("20000", e.Elements().First().Value))
+            Assert.EndsWith("_" & HashDosValores(xml) & ".xml", frm.txtPathXML.Text)
+            Assert.Contains("Almeida & Filhos Ltda", Valores(xml, "nomeContratado"))
+            If tipo = "guiaSP-SADT" Then Assert.Contains("Eletrocardiograma & laudo", Valores(xml, "descricaoProcedimento"))
             frm.btnFechar.PerformClick()
         Next
     End Sub
