@@ -437,7 +437,7 @@ Partial Public Class frmTISS_SQL
                 strXML = strXML & Environment.NewLine & "                    <ans:dadosAutorizacao>"
                 ' The insurer guide number controls three fields. senha and dataValidadeSenha at
                 ' 396 use the same condition, so they are written only when that number is
-                ' present.
+                ' present; dataValidadeSenha also only when it is stored.
                 If String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim <> String.Empty Then
                     strXML = strXML & Environment.NewLine & "                        <ans:numeroGuiaOperadora>" & String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim & "</ans:numeroGuiaOperadora>"
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim
@@ -451,8 +451,10 @@ Partial Public Class frmTISS_SQL
                 If String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim <> String.Empty Then
                     strXML = strXML & Environment.NewLine & "                        <ans:senha>" & String.Empty & myDS.Tables(0).Rows(x).Item("senha").ToString.Trim & "</ans:senha>"
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("senha").ToString.Trim
-                    strXML = strXML & Environment.NewLine & "                        <ans:dataValidadeSenha>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString).ToString("yyyy-MM-dd") & "</ans:dataValidadeSenha>"
-                    strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString).ToString("yyyy-MM-dd")
+                    If myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString.Trim <> String.Empty Then
+                        strXML = strXML & Environment.NewLine & "                        <ans:dataValidadeSenha>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString).ToString("yyyy-MM-dd") & "</ans:dataValidadeSenha>"
+                        strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString).ToString("yyyy-MM-dd")
+                    End If
                 End If
                 strXML = strXML & Environment.NewLine & "                    </ans:dadosAutorizacao>"
                 strXML = strXML & Environment.NewLine & "                    <ans:dadosBeneficiario>"
@@ -549,12 +551,16 @@ Partial Public Class frmTISS_SQL
                         strXML = strXML & Environment.NewLine & "                            <ans:dataExecucao>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoLiberacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataExecucao>"
                         strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoLiberacao").ToString).ToString("yyyy-MM-dd")
                     End If
-                    ' Only the time part is written. A time-only value parsed here gets a date
-                    ' that is then discarded by the format.
-                    strXML = strXML & Environment.NewLine & "                            <ans:horaInicial>" & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim).ToString("HH:mm:ss") & "</ans:horaInicial>"
-                    strHash = strHash & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim).ToString("HH:mm:ss")
-                    strXML = strXML & Environment.NewLine & "                            <ans:horaFinal>" & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim).ToString("HH:mm:ss") & "</ans:horaFinal>"
-                    strHash = strHash & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim).ToString("HH:mm:ss")
+                    ' Only the time part is written, and only when a time is stored. A time-only
+                    ' value parsed here gets a date that is then discarded by the format.
+                    If myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim <> String.Empty Then
+                        strXML = strXML & Environment.NewLine & "                            <ans:horaInicial>" & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim).ToString("HH:mm:ss") & "</ans:horaInicial>"
+                        strHash = strHash & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim).ToString("HH:mm:ss")
+                    End If
+                    If myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim <> String.Empty Then
+                        strXML = strXML & Environment.NewLine & "                            <ans:horaFinal>" & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim).ToString("HH:mm:ss") & "</ans:horaFinal>"
+                        strHash = strHash & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim).ToString("HH:mm:ss")
+                    End If
                     strXML = strXML & Environment.NewLine & "                            <ans:procedimento>"
                     strXML = strXML & Environment.NewLine & "                                <ans:codigoTabela>" & String.Empty & myDS.Tables(0).Rows(x).Item("codigoTabela").ToString.Trim & "</ans:codigoTabela>"
                     strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("codigoTabela").ToString.Trim

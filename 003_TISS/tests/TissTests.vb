@@ -178,8 +178,10 @@ Public Class TissTests
 
     <Fact>
     Public Sub T5_GuiaSPSADTGroupsTheRowsIntoGuides()
-        ' Guide 1004 has no authorization date.
-        Consult("UPDATE Itens_recepcao SET data_Autorizacao = NULL WHERE registro = ?", 5)
+        ' Guide 1004 has no authorization date nor times; guide 1003 an operator number with no
+        ' password validity date.
+        Consult("UPDATE Itens_recepcao SET data_Autorizacao = NULL, hora_Inicial = NULL, hora_Final = NULL WHERE registro = ?", 5)
+        Consult("UPDATE Itens_recepcao SET guia_Operadora = ? WHERE registro = ?", "556677", 3)
         Abrir()
         Filtrar("guiaSP-SADT", "Eletrocardiograma")
         frm.chkPessoaJuridica.Checked = True
@@ -193,6 +195,9 @@ Public Class TissTests
         Assert.Equal({2, 1}, guias.Select(Function(g) Valores(New XDocument(g), "procedimentoExecutado").Length))
         Assert.Equal("Clínica Almeida Ltda", Valores(xml, "nomeContratado").First())
         Assert.Equal({"2026-12-03"}, Valores(xml, "dataAutorizacao"))
+        Assert.Equal({"556677"}, Valores(xml, "numeroGuiaOperadora"))
+        Assert.Empty(Valores(xml, "dataValidadeSenha"))
+        Assert.Equal({"10:00:00", "10:20:00"}, Valores(xml, "horaInicial"))
     End Sub
 
     <Fact>
