@@ -6,7 +6,7 @@ namespace computersLAN
     class IpComputer
     {
         public string NameComputer { get;  private set; }
-        public  string adressIpComputer { get; private set; }
+        public  string SubnetComputer { get; private set; }
         public IpComputer()
         {
             this.NameComputer = Dns.GetHostName();
@@ -17,10 +17,10 @@ namespace computersLAN
             // host has none.
             foreach (IPAddress addr in TheHost.AddressList)
             {
-                if (System.Net.IPAddress.Parse(addr.ToString()).AddressFamily == AddressFamily.InterNetwork)
+                if (addr.AddressFamily == AddressFamily.InterNetwork)
                 {
                     string[] str = addr.ToString().Replace(".", " ").Split();
-                    this.adressIpComputer = str[0] + "." + str[1] + "." + str[2];
+                    this.SubnetComputer = str[0] + "." + str[1] + "." + str[2];
                 }
             }
         }

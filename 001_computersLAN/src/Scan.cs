@@ -11,7 +11,6 @@ namespace computersLAN
         private delegate void SetControlValueCallback(Control oControl, string propName, object propValue);
         public Scan(string subnet, ProgressBar pgb, ListView lstv,  Label msg)
         {
-            string info = string.Empty;
             SetControlPropertyValue(pgb, "Maximum", 254);
             SetControlPropertyValue(pgb, "Value", 0);
             SetControlPropertyValue(msg, "Text", "Aguarde...");
@@ -39,9 +38,9 @@ namespace computersLAN
                         {
 
                             IPAddress HostIP = IPAddress.Parse(subnet + ip);
-                            IPHostEntry HostName = Dns.GetHostEntry(HostIP);
+                            IPHostEntry HostEntry = Dns.GetHostEntry(HostIP);
 
-                            lstv.Invoke(new Action(() => lstv.Items.Add(new ListViewItem(new string[] { HostIP.ToString(), HostName.HostName.ToString().ToUpper() }))));
+                            lstv.Invoke(new Action(() => lstv.Items.Add(new ListViewItem(new string[] { HostIP.ToString(), HostEntry.HostName.ToUpper() }))));
                            
 
                         }

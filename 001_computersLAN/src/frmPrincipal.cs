@@ -16,13 +16,13 @@ namespace computersLAN
             IpComputer ip = new IpComputer();
             Text = "Computadores da rede";
             ClientSize = new System.Drawing.Size(420, 380);
-            lblComputador.Text = "Computador: " + ip.NameComputer + "   Rede: " + ip.adressIpComputer;
+            lblComputador.Text = "Computador: " + ip.NameComputer + "   Rede: " + ip.SubnetComputer;
             lstvComputadores.Columns.Add("IP", 150);
             lstvComputadores.Columns.Add("Nome", 250);
             Controls.AddRange(new Control[] { lstvComputadores, pgbScan, btnScan, lblComputador, lblMsg });
             btnScan.Click += delegate
             {
-                new Thread(() => new Scan(ip.adressIpComputer, pgbScan, lstvComputadores, lblMsg)) { IsBackground = true }.Start();
+                new Thread(() => new Scan(ip.SubnetComputer, pgbScan, lstvComputadores, lblMsg)) { IsBackground = true }.Start();
             };
         }
     }

@@ -9,15 +9,15 @@ namespace computersLAN.Tests
     public class LanTests
     {
         [Fact]
-        public void L1_IdentifiesThisComputerAndItsSubnet()
+        public void IdentifiesThisComputerAndItsSubnet()
         {
             IpComputer ip = new IpComputer();
             Assert.Equal("escritorio", ip.NameComputer);
-            Assert.Equal("127.0.0", ip.adressIpComputer);
+            Assert.Equal("127.0.0", ip.SubnetComputer);
         }
 
         [Fact]
-        public void L2_ScanListsTheNamedHostsOfTheSubnet()
+        public void ScanListsTheNamedHostsOfTheSubnet()
         {
             using (frmPrincipal frm = new frmPrincipal())
             {
