@@ -13,7 +13,7 @@ Public Class frmPrincipal
     ''' The header line is written only when the file is created. Every later call appends one line
     ''' of date and time, step, and error.
     ''' </summary>
-    Private Sub writeLogErro(ByVal comando As String, ByVal wrong As String)
+    Private Sub writeLogErro(ByVal comando As String, ByVal erro As String)
 
         ' log de erro se dá atraves deste método 
         If Not File.Exists(Application.StartupPath & "\Logs\erroDataRep.txt") Then
@@ -27,7 +27,7 @@ Public Class frmPrincipal
         End If
 
         Dim erroLog As New StreamWriter(Application.StartupPath & "\Logs\erroDataRep.txt", True)
-        erroLog.WriteLine(Date.Now & " - " & comando & " - " & wrong)
+        erroLog.WriteLine(Date.Now & " - " & comando & " - " & erro)
         erroLog.Flush()
         erroLog.Close()
         erroLog.Dispose()
@@ -74,17 +74,17 @@ Public Class frmPrincipal
             '' executar cópia
             Using fs As New FileStream(Application.StartupPath & "\" & fileName, FileMode.Open)
                 Using wfs As New FileStream(directoryBackup & "\" & fileName, FileMode.Create)
-                    Dim wlg As Long, bty As Integer, buf(1024) As Byte
+                    Dim fileLength As Long, bytesRead As Integer, buf(1024) As Byte
 
-                    wlg = fs.Length
-                    Do While fs.Position < wlg
-                        bty = fs.Read(buf, 0, 1024)
-                        wfs.Write(buf, 0, bty)
-                        ' Position is divided by wlg as a Double, and the result is rounded into
-                        ' the Integer Value against the default Maximum of 100. For a 10,000-byte
-                        ' file, wlg is 10,000; after the first 1,024-byte read this gives 10.24,
-                        ' shown as 10.
-                        pgbCopiarBancoDados.Value = (fs.Position / wlg) * 100
+                    fileLength = fs.Length
+                    Do While fs.Position < fileLength
+                        bytesRead = fs.Read(buf, 0, 1024)
+                        wfs.Write(buf, 0, bytesRead)
+                        ' Position is divided by fileLength as a Double, and the result is rounded
+                        ' into the Integer Value against the default Maximum of 100. For a
+                        ' 10,000-byte file, fileLength is 10,000; after the first 1,024-byte read
+                        ' this gives 10.24, shown as 10.
+                        pgbCopiarBancoDados.Value = (fs.Position / fileLength) * 100
                         Application.DoEvents()
                     Loop
 

@@ -45,14 +45,14 @@ Public Class DataRepTests
     End Function
 
     <Fact>
-    Public Sub R1_FindsTheDatabaseBesideTheProgram()
+    Public Sub FindsTheDatabaseBesideTheProgram()
         Abrir()
         Assert.Equal("Siga os passoas abaixo --- " & pasta & "\Consult.mdb", frm.txtMsg.Text)
         Assert.True(frm.btnCopiarBancoDados.Enabled)
     End Sub
 
     <Fact>
-    Public Sub R1_TheLastDatabaseOfTheListIsChosen()
+    Public Sub TheLastDatabaseOfTheListIsChosen()
         File.Copy(Path.Combine(pasta, "Consult.mdb"), Path.Combine(pasta, "Contas.mdb"))
         File.Copy(Path.Combine(pasta, "Consult.mdb"), Path.Combine(pasta, "Hemodoc.mdb"))
         Abrir()
@@ -60,7 +60,7 @@ Public Class DataRepTests
     End Sub
 
     <Fact>
-    Public Sub R1_NoDatabaseDisablesStep1()
+    Public Sub NoDatabaseDisablesStep1()
         File.Delete(Path.Combine(pasta, "Consult.mdb"))
         Abrir()
         Assert.EndsWith("\Banco de dados não encontrado!", frm.txtMsg.Text)
@@ -69,7 +69,7 @@ Public Class DataRepTests
     End Sub
 
     <Fact>
-    Public Sub R2_CopiesTheDatabaseIntoABackFolder()
+    Public Sub CopiesTheDatabaseIntoABackFolder()
         Abrir()
         frm.btnCopiarBancoDados.PerformClick()
         Dim backup As String = Assert.Single(Directory.GetDirectories(pasta, "Back*"))
@@ -81,7 +81,7 @@ Public Class DataRepTests
     End Sub
 
     <Fact>
-    Public Sub R3_CompactsTheDatabaseUnderItsOwnName()
+    Public Sub CompactsTheDatabaseUnderItsOwnName()
         CopiarECompactar()
         Assert.Empty(dialogos.Messages)
         Assert.False(File.Exists(Path.Combine(pasta, "BKPDTDCConsult.mdb")))
@@ -91,7 +91,7 @@ Public Class DataRepTests
     End Sub
 
     <Fact>
-    Public Sub R3_AFailedCompactionPutsTheDatabaseBack()
+    Public Sub AFailedCompactionPutsTheDatabaseBack()
         Dim danificado() As Byte = Enumerable.Repeat(CByte(7), 5000).ToArray()
         File.WriteAllBytes(Path.Combine(pasta, "Consult.mdb"), danificado)
         CopiarECompactar()
@@ -102,7 +102,7 @@ Public Class DataRepTests
     End Sub
 
     <Fact>
-    Public Sub R4_ReindexRemovesTheRepeatsAndCreatesTheIndexes()
+    Public Sub ReindexRemovesTheRepeatsAndCreatesTheIndexes()
         CopiarECompactar()
         frm.btnReindexarBancoDados.PerformClick()
         Assert.Empty(dialogos.Messages)
@@ -117,7 +117,7 @@ Public Class DataRepTests
     End Sub
 
     <Fact>
-    Public Sub R4_AnyOtherFailureIsLoggedAndShown()
+    Public Sub AnyOtherFailureIsLoggedAndShown()
         Consulta("INSERT INTO Agenda_P (registro, data, hora, medico) VALUES (?, ?, ?, ?), (?, ?, ?, ?)", 1, "2026-12-01", "08:00", 1, 2, "2026-12-01", "08:00", 1)
         CopiarECompactar()
         frm.btnReindexarBancoDados.PerformClick()
@@ -129,7 +129,7 @@ Public Class DataRepTests
     End Sub
 
     <Fact>
-    Public Sub R5_EachFailureIsLoggedUnderOneHeader()
+    Public Sub EachFailureIsLoggedUnderOneHeader()
         CopiarECompactar()
         frm.btnReindexarBancoDados.PerformClick()
         CopiarECompactar()
