@@ -1,4 +1,0 @@
-Partial Class frmTISS_SQL
-    Inherits System.Windows.Forms.Form
-
-End Class
