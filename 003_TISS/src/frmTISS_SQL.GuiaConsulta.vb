@@ -17,8 +17,8 @@ Partial Public Class frmTISS_SQL
     Private Sub guiaConsultaV30301()
         ' Starts each run from empty fields, because the loop below only appends to them.
         Dim dsConsulta As New DataSet
-        Dim NomeContratadoPessoaFisica As String = String.Empty
-        Dim CnesPFisico As String = String.Empty
+        Dim nomeContratado As String = String.Empty
+        Dim CNES As String = String.Empty
         Dim nomeProfissional As String = String.Empty
         Dim conselhoProfissional As String = String.Empty
         Dim numeroConselhoProfissional As String = String.Empty
@@ -30,11 +30,11 @@ Partial Public Class frmTISS_SQL
         txtXML.Text = String.Empty
         ' Collects the plain values of each section in the order they are written, and is flushed
         ' into txtHASH after every guide.
-        Dim _tipoTransacao As Object
-        Dim conteudoXML As Object = String.Empty
+        Dim conteudoHASH As String
+        Dim conteudoXML As String = String.Empty
         ' Cleared here because the hash input is built by appending to this box.
         txtHASH.Text = String.Empty
-        _tipoTransacao = String.Empty
+        conteudoHASH = String.Empty
         vSql = "SELECT registroANS, numeroGuiaPrestador, numeroGuiaOperadora, numeroCarteira, atendimentoRN, nomeBeneficiario, numeroCNS, nomeContratadoFISICO, nomeContratadoJURIDICO, CNESFISICO, CNESJURIDICO, nomeProfissional, conselhoProfissional, numeroConselhoProfissional, UF, CBOS, indicacaoAcidente, dataAtendimento, dataLiberacao, tipoConsulta, codigoTabela, codigoProcedimento, valorProcedimento, registroConvenio, registroMedico FROM v_Guia_ConsultaV30301 WHERE "
         ' One of the two date options must be checked, because every later clause begins with
         ' "And".
@@ -115,38 +115,38 @@ Partial Public Class frmTISS_SQL
         conteudoXML = conteudoXML & System.Environment.NewLine & "    <ans:cabecalho>"
         conteudoXML = conteudoXML & System.Environment.NewLine & "        <ans:identificacaoTransacao>"
         conteudoXML = conteudoXML & System.Environment.NewLine & "            <ans:tipoTransacao>ENVIO_LOTE_GUIAS</ans:tipoTransacao>"
-        _tipoTransacao = "ENVIO_LOTE_GUIAS"
+        conteudoHASH = "ENVIO_LOTE_GUIAS"
         ' The batch number is written twice, here and in numeroLote, and both occurrences are part
         ' of the hash input.
         conteudoXML = conteudoXML & System.Environment.NewLine & "            <ans:sequencialTransacao>" & txtNLote.Text.Trim & "</ans:sequencialTransacao>"
-        _tipoTransacao = _tipoTransacao & txtNLote.Text.Trim
+        conteudoHASH = conteudoHASH & txtNLote.Text.Trim
         conteudoXML = conteudoXML & System.Environment.NewLine & "            <ans:dataRegistroTransacao>" & data & "</ans:dataRegistroTransacao>"
-        _tipoTransacao = _tipoTransacao & data
+        conteudoHASH = conteudoHASH & data
         conteudoXML = conteudoXML & System.Environment.NewLine & "            <ans:horaRegistroTransacao>" & hora & "</ans:horaRegistroTransacao>"
-        _tipoTransacao = _tipoTransacao & hora
+        conteudoHASH = conteudoHASH & hora
         conteudoXML = conteudoXML & System.Environment.NewLine & "        </ans:identificacaoTransacao>"
         conteudoXML = conteudoXML & System.Environment.NewLine & "        <ans:origem>"
         conteudoXML = conteudoXML & System.Environment.NewLine & "            <ans:identificacaoPrestador>"
         ' The element name comes straight from the combo box text, so it must be a valid element
         ' name from the schema.
         conteudoXML = conteudoXML & System.Environment.NewLine & "                <ans:" & cbCodigoPrestadorOperadora.Text & ">" & txtCodOperadora.Text.Trim & "</ans:" & cbCodigoPrestadorOperadora.Text & ">"
-        _tipoTransacao = _tipoTransacao & txtCodOperadora.Text.Trim
+        conteudoHASH = conteudoHASH & txtCodOperadora.Text.Trim
         conteudoXML = conteudoXML & System.Environment.NewLine & "            </ans:identificacaoPrestador>"
         conteudoXML = conteudoXML & System.Environment.NewLine & "        </ans:origem>"
         conteudoXML = conteudoXML & System.Environment.NewLine & "        <ans:destino>"
         ' The batch destination is the registroANS of the first row only. Each guide still writes
         ' its own registroANS below.
-        conteudoXML = conteudoXML & System.Environment.NewLine & "            <ans:registroANS>" & String.Empty & dsConsulta.Tables(0).Rows(0)("registroANS").ToString & "</ans:registroANS>"
-        _tipoTransacao = _tipoTransacao & String.Empty & dsConsulta.Tables(0).Rows(0)("registroANS").ToString
+        conteudoXML = conteudoXML & System.Environment.NewLine & "            <ans:registroANS>" & dsConsulta.Tables(0).Rows(0)("registroANS").ToString & "</ans:registroANS>"
+        conteudoHASH = conteudoHASH & dsConsulta.Tables(0).Rows(0)("registroANS").ToString
         conteudoXML = conteudoXML & System.Environment.NewLine & "        </ans:destino>"
         ' Must match the version in the schemaLocation above, and is included in the hash input.
         conteudoXML = conteudoXML & System.Environment.NewLine & "        <ans:Padrao>3.03.01</ans:Padrao>"
-        _tipoTransacao = _tipoTransacao & "3.03.01"
+        conteudoHASH = conteudoHASH & "3.03.01"
         conteudoXML = conteudoXML & System.Environment.NewLine & "    </ans:cabecalho>"
         conteudoXML = conteudoXML & System.Environment.NewLine & "    <ans:prestadorParaOperadora>"
         conteudoXML = conteudoXML & System.Environment.NewLine & "        <ans:loteGuias>"
         conteudoXML = conteudoXML & System.Environment.NewLine & "            <ans:numeroLote>" & txtNLote.Text.Trim & "</ans:numeroLote>"
-        _tipoTransacao = _tipoTransacao & txtNLote.Text.Trim
+        conteudoHASH = conteudoHASH & txtNLote.Text.Trim
         conteudoXML = conteudoXML & System.Environment.NewLine & "            <ans:guiasTISS>"
         For Each Row As DataRow In dsConsulta.Tables(0).Rows
             ' The executor data comes either from each record's own doctor or from the single
@@ -156,8 +156,8 @@ Partial Public Class frmTISS_SQL
                 ' The legal-entity option swaps in the company name and CNES. The professional
                 ' fields are read the same way in both branches.
                 If chkPessoaJuridica.Checked = True Then
-                    NomeContratadoPessoaFisica = Row.Item("nomeContratadoJURIDICO").ToString.Trim
-                    CnesPFisico = Row.Item("CNESJURIDICO").ToString.Trim
+                    nomeContratado = Row.Item("nomeContratadoJURIDICO").ToString.Trim
+                    CNES = Row.Item("CNESJURIDICO").ToString.Trim
                     nomeProfissional = Row.Item("nomeProfissional").ToString.Trim
                     conselhoProfissional = Row.Item("conselhoProfissional").ToString.Trim
                     numeroConselhoProfissional = Row.Item("numeroConselhoProfissional").ToString.Trim
@@ -255,8 +255,8 @@ Partial Public Class frmTISS_SQL
                     cnn.Close()
                 Else
                     ' This branch uses the individual name and CNES of the doctor on the record.
-                    NomeContratadoPessoaFisica = Row.Item("nomeContratadoFISICO").ToString.Trim
-                    CnesPFisico = Row.Item("CNESFISICO").ToString
+                    nomeContratado = Row.Item("nomeContratadoFISICO").ToString.Trim
+                    CNES = Row.Item("CNESFISICO").ToString
                     nomeProfissional = Row.Item("nomeProfissional").ToString.Trim
                     conselhoProfissional = Row.Item("conselhoProfissional").ToString.Trim
                     numeroConselhoProfissional = Row.Item("numeroConselhoProfissional").ToString.Trim
@@ -360,8 +360,8 @@ Partial Public Class frmTISS_SQL
                 If dr.HasRows Then
                     dr.Read()
                     If chkPessoaJuridica.Checked = True Then
-                        NomeContratadoPessoaFisica = dr("nomeContratadoJURIDICO").ToString
-                        CnesPFisico = dr("CNESJURIDICO").ToString
+                        nomeContratado = dr("nomeContratadoJURIDICO").ToString
+                        CNES = dr("CNESJURIDICO").ToString
                         nomeProfissional = dr("nomeProfissional").ToString
                         conselhoProfissional = dr("conselhoProfissional").ToString
                         numeroConselhoProfissional = dr("numeroConselhoProfissional").ToString
@@ -450,8 +450,8 @@ Partial Public Class frmTISS_SQL
                         dsConsultaCodPrestador.Dispose()
                         cnn.Close()
                     Else
-                        NomeContratadoPessoaFisica = dr("nomeContratadoFISICO").ToString
-                        CnesPFisico = dr("CNESFISICO").ToString
+                        nomeContratado = dr("nomeContratadoFISICO").ToString
+                        CNES = dr("CNESFISICO").ToString
                         nomeProfissional = dr("nomeProfissional").ToString
                         conselhoProfissional = dr("conselhoProfissional").ToString
                         numeroConselhoProfissional = dr("numeroConselhoProfissional").ToString
@@ -539,8 +539,8 @@ Partial Public Class frmTISS_SQL
                         cnn.Close()
                     End If
                 Else
-                    NomeContratadoPessoaFisica = String.Empty
-                    CnesPFisico = String.Empty
+                    nomeContratado = String.Empty
+                    CNES = String.Empty
                     nomeProfissional = String.Empty
                     conselhoProfissional = String.Empty
                     numeroConselhoProfissional = String.Empty
@@ -561,78 +561,78 @@ Partial Public Class frmTISS_SQL
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:cabecalhoConsulta>"
             ' Each guide carries its own registroANS, which may differ from the header destination
             ' taken from the first row.
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:registroANS>" & String.Empty & Row.Item("registroANS").ToString.Trim & "</ans:registroANS>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("registroANS").ToString.Trim
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:numeroGuiaPrestador>" & String.Empty & Row.Item("numeroGuiaPrestador").ToString.Trim & "</ans:numeroGuiaPrestador>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("numeroGuiaPrestador").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:registroANS>" & Row.Item("registroANS").ToString.Trim & "</ans:registroANS>"
+            conteudoHASH = conteudoHASH & Row.Item("registroANS").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:numeroGuiaPrestador>" & Row.Item("numeroGuiaPrestador").ToString.Trim & "</ans:numeroGuiaPrestador>"
+            conteudoHASH = conteudoHASH & Row.Item("numeroGuiaPrestador").ToString.Trim
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    </ans:cabecalhoConsulta>"
             ' numeroGuiaOperadora is emitted only when non-blank, and the hash input follows the
             ' same condition, so the two stay aligned.
-            If String.Empty & Row.Item("numeroGuiaOperadora").ToString.Trim <> String.Empty Then
-                conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:numeroGuiaOperadora>" & String.Empty & Row.Item("numeroGuiaOperadora").ToString.Trim & "</ans:numeroGuiaOperadora>"
-                _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("numeroGuiaOperadora").ToString.Trim
+            If Row.Item("numeroGuiaOperadora").ToString.Trim <> String.Empty Then
+                conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:numeroGuiaOperadora>" & Row.Item("numeroGuiaOperadora").ToString.Trim & "</ans:numeroGuiaOperadora>"
+                conteudoHASH = conteudoHASH & Row.Item("numeroGuiaOperadora").ToString.Trim
             End If
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:dadosBeneficiario>"
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:numeroCarteira>" & String.Empty & Row.Item("numeroCarteira").ToString.Trim & "</ans:numeroCarteira>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("numeroCarteira").ToString.Trim
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:atendimentoRN>" & String.Empty & Row.Item("atendimentoRN").ToString.Trim & "</ans:atendimentoRN>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("atendimentoRN").ToString.Trim
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeBeneficiario>" & String.Empty & System.Security.SecurityElement.Escape(Row.Item("nomeBeneficiario").ToString.Trim) & "</ans:nomeBeneficiario>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("nomeBeneficiario").ToString.Trim
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:numeroCNS>" & String.Empty & Row.Item("numeroCNS").ToString.Trim & "</ans:numeroCNS>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("numeroCNS").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:numeroCarteira>" & Row.Item("numeroCarteira").ToString.Trim & "</ans:numeroCarteira>"
+            conteudoHASH = conteudoHASH & Row.Item("numeroCarteira").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:atendimentoRN>" & Row.Item("atendimentoRN").ToString.Trim & "</ans:atendimentoRN>"
+            conteudoHASH = conteudoHASH & Row.Item("atendimentoRN").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeBeneficiario>" & System.Security.SecurityElement.Escape(Row.Item("nomeBeneficiario").ToString.Trim) & "</ans:nomeBeneficiario>"
+            conteudoHASH = conteudoHASH & Row.Item("nomeBeneficiario").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:numeroCNS>" & Row.Item("numeroCNS").ToString.Trim & "</ans:numeroCNS>"
+            conteudoHASH = conteudoHASH & Row.Item("numeroCNS").ToString.Trim
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    </ans:dadosBeneficiario>"
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:contratadoExecutante>"
             ' The element name comes from the Tag column of the provider mapping, and only the
             ' code value goes into the hash.
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:" & tagPrestador & ">" & codPrestador & "</ans:" & tagPrestador & ">"
-            _tipoTransacao = _tipoTransacao & codPrestador
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeContratado>" & System.Security.SecurityElement.Escape(NomeContratadoPessoaFisica) & "</ans:nomeContratado>"
-            _tipoTransacao = _tipoTransacao & NomeContratadoPessoaFisica
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:CNES>" & CnesPFisico & "</ans:CNES>"
-            _tipoTransacao = _tipoTransacao & CnesPFisico
+            conteudoHASH = conteudoHASH & codPrestador
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeContratado>" & System.Security.SecurityElement.Escape(nomeContratado) & "</ans:nomeContratado>"
+            conteudoHASH = conteudoHASH & nomeContratado
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:CNES>" & CNES & "</ans:CNES>"
+            conteudoHASH = conteudoHASH & CNES
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    </ans:contratadoExecutante>"
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:profissionalExecutante>"
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:nomeProfissional>" & System.Security.SecurityElement.Escape(nomeProfissional) & "</ans:nomeProfissional>"
-            _tipoTransacao = _tipoTransacao & nomeProfissional
+            conteudoHASH = conteudoHASH & nomeProfissional
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:conselhoProfissional>" & conselhoProfissional & "</ans:conselhoProfissional>"
-            _tipoTransacao = _tipoTransacao & conselhoProfissional
+            conteudoHASH = conteudoHASH & conselhoProfissional
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:numeroConselhoProfissional>" & numeroConselhoProfissional & "</ans:numeroConselhoProfissional>"
-            _tipoTransacao = _tipoTransacao & numeroConselhoProfissional
+            conteudoHASH = conteudoHASH & numeroConselhoProfissional
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:UF>" & UF & "</ans:UF>"
-            _tipoTransacao = _tipoTransacao & UF
+            conteudoHASH = conteudoHASH & UF
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:CBOS>" & CBOS & "</ans:CBOS>"
-            _tipoTransacao = _tipoTransacao & CBOS
+            conteudoHASH = conteudoHASH & CBOS
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    </ans:profissionalExecutante>"
             ' The accident indicator is written exactly as stored, after trimming.
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:indicacaoAcidente>" & String.Empty & Row.Item("indicacaoAcidente").ToString.Trim & "</ans:indicacaoAcidente>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("indicacaoAcidente").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:indicacaoAcidente>" & Row.Item("indicacaoAcidente").ToString.Trim & "</ans:indicacaoAcidente>"
+            conteudoHASH = conteudoHASH & Row.Item("indicacaoAcidente").ToString.Trim
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    <ans:dadosAtendimento>"
             If rbDataAtendimento.Checked = True Then
                 ' When filtering by appointment date, that date goes into dataAtendimento as
                 ' yyyy-MM-dd.
                 conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:dataAtendimento>" & Convert.ToDateTime(Row.Item("dataAtendimento").ToString).ToString("yyyy-MM-dd") & "</ans:dataAtendimento>"
-                _tipoTransacao = _tipoTransacao & Convert.ToDateTime(Row.Item("dataAtendimento").ToString).ToString("yyyy-MM-dd")
+                conteudoHASH = conteudoHASH & Convert.ToDateTime(Row.Item("dataAtendimento").ToString).ToString("yyyy-MM-dd")
             Else
                 ' When filtering by release date, the release date is written into the
                 ' dataAtendimento element.
                 conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:dataAtendimento>" & Convert.ToDateTime(Row.Item("dataLiberacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataAtendimento>"
-                _tipoTransacao = _tipoTransacao & Convert.ToDateTime(Row.Item("dataLiberacao").ToString).ToString("yyyy-MM-dd")
+                conteudoHASH = conteudoHASH & Convert.ToDateTime(Row.Item("dataLiberacao").ToString).ToString("yyyy-MM-dd")
             End If
             ' tipoConsulta, codigoTabela and codigoProcedimento are copied as stored. Any code
             ' translation has to happen in the view.
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:tipoConsulta>" & String.Empty & Row.Item("tipoConsulta").ToString.Trim & "</ans:tipoConsulta>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("tipoConsulta").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:tipoConsulta>" & Row.Item("tipoConsulta").ToString.Trim & "</ans:tipoConsulta>"
+            conteudoHASH = conteudoHASH & Row.Item("tipoConsulta").ToString.Trim
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        <ans:procedimento>"
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                            <ans:codigoTabela>" & String.Empty & Row.Item("codigoTabela").ToString.Trim & "</ans:codigoTabela>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("codigoTabela").ToString.Trim
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                            <ans:codigoProcedimento>" & String.Empty & Row.Item("codigoProcedimento").ToString.Trim & "</ans:codigoProcedimento>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Row.Item("codigoProcedimento").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                            <ans:codigoTabela>" & Row.Item("codigoTabela").ToString.Trim & "</ans:codigoTabela>"
+            conteudoHASH = conteudoHASH & Row.Item("codigoTabela").ToString.Trim
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                            <ans:codigoProcedimento>" & Row.Item("codigoProcedimento").ToString.Trim & "</ans:codigoProcedimento>"
+            conteudoHASH = conteudoHASH & Row.Item("codigoProcedimento").ToString.Trim
             ' The value is formatted with two decimals and no grouping. Any decimal comma from the
             ' current culture is swapped for a point, so 150.5 under a comma culture becomes
             ' "150,50", then "150.50". The hash input gets the same string.
-            conteudoXML = conteudoXML & System.Environment.NewLine & "                            <ans:valorProcedimento>" & String.Empty & Convert.ToDecimal(Row.Item("valorProcedimento").ToString).ToString("0.00").Replace(",", ".") & "</ans:valorProcedimento>"
-            _tipoTransacao = _tipoTransacao & String.Empty & Convert.ToDecimal(Row.Item("valorProcedimento").ToString).ToString("0.00").Replace(",", ".")
+            conteudoXML = conteudoXML & System.Environment.NewLine & "                            <ans:valorProcedimento>" & Convert.ToDecimal(Row.Item("valorProcedimento").ToString).ToString("0.00").Replace(",", ".") & "</ans:valorProcedimento>"
+            conteudoHASH = conteudoHASH & Convert.ToDecimal(Row.Item("valorProcedimento").ToString).ToString("0.00").Replace(",", ".")
             conteudoXML = conteudoXML & System.Environment.NewLine & "                        </ans:procedimento>"
             conteudoXML = conteudoXML & System.Environment.NewLine & "                    </ans:dadosAtendimento>"
             conteudoXML = conteudoXML & System.Environment.NewLine & "                </ans:guiaConsulta>"
@@ -640,8 +640,8 @@ Partial Public Class frmTISS_SQL
             ' and cleared, so the next guide starts empty.
             txtXML.Text = txtXML.Text & conteudoXML
             conteudoXML = String.Empty
-            txtHASH.Text = txtHASH.Text & _tipoTransacao
-            _tipoTransacao = String.Empty
+            txtHASH.Text = txtHASH.Text & conteudoHASH
+            conteudoHASH = String.Empty
             ' Lets the form repaint between records during long batches.
             Application.DoEvents()
         Next
@@ -667,7 +667,7 @@ Partial Public Class frmTISS_SQL
         ' The file name is the trimmed batch number padded to 20 characters, with every space
         ' turned into a zero, then "_", the hash and ".xml", all lowercased. For example, batch
         ' "123" gives "00000000000000000123_<hash>.xml".
-        txtPathXML.Text = (Convert.ToString(Application.StartupPath & "\" & "XML" & "\" & txtNLote.Text.Trim.PadLeft(20).Replace(" ", "0") & "_" & ResultHash & ".xml")).ToLower
+        txtPathXML.Text = (Application.StartupPath & "\XML\" & txtNLote.Text.Trim.PadLeft(20).Replace(" ", "0") & "_" & ResultHash & ".xml").ToLower
         ' An existing file with the same name is left untouched, and the success message below is
         ' still shown.
         If File.Exists(txtPathXML.Text) = False Then
