@@ -31,11 +31,11 @@ Partial Public Class frmTISS_SQL
         txtXML.Text = String.Empty
 
         'Declara variável
-        Dim strXML As Object = String.Empty
+        Dim strXML As String = String.Empty
 
         'Limpar variável para gerar o MD5 Hash
         txtHASH.Text = String.Empty
-        Dim strHash As Object = String.Empty
+        Dim strHash As String = String.Empty
 
         'Armazena comando SQL
         vSql = "SELECT registroANS, numeroGuiaPrestador, numeroGuiaOperadora, " &
@@ -111,7 +111,7 @@ Partial Public Class frmTISS_SQL
 
         'Adiciona clausula de ordenação
         If rbDataAtendimento.Checked = True Then
-            ' numeroGuiaPrestador must stay the first sort key. The loop at 478 groups only
+            ' numeroGuiaPrestador must stay the first sort key. The guide loop below groups only
             ' consecutive rows with the same number, so any other order would split one guide into
             ' several.
             vSql &= "ORDER BY v_Guia_SPSADTV30301.numeroGuiaPrestador, v_Guia_SPSADTV30301.dataExecucaoAtendimento, v_Guia_SPSADTV30301.descricaoProcedimento"
@@ -128,7 +128,7 @@ Partial Public Class frmTISS_SQL
         'Verifica os dados do dataset se não retornou dados, avisa
         txtTotalContas.Text = myDS.Tables(0).Rows.Count.ToString
 
-        ' This guard also protects Rows(0) at 152, which needs at least one row.
+        ' This guard also protects Rows(0) below, which needs at least one row.
         If myDS.Tables(0).Rows.Count = 0 Then
             Me.Cursor = Cursors.Default
             MessageBox.Show("Não há informações para os critérios informados para geração do arquivo XML!", "Sem Informações para os Critérios", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -157,7 +157,7 @@ Partial Public Class frmTISS_SQL
             ' the XML. Any element added, removed or reordered in the XML needs the same change
             ' here, or the hash stops matching the content.
             strHash = "ENVIO_LOTE_GUIAS"
-            ' The batch number is hashed twice, once here and once at 161, matching its two
+            ' The batch number is hashed twice, once here and once in numeroLote, matching its two
             ' elements.
             strXML = strXML & Environment.NewLine & "            <ans:sequencialTransacao>" & Me.txtNLote.Text.Trim & "</ans:sequencialTransacao>"
             strHash = strHash & Me.txtNLote.Text.Trim
@@ -177,8 +177,8 @@ Partial Public Class frmTISS_SQL
             strXML = strXML & Environment.NewLine & "        <ans:destino>"
             ' The destination registration is taken from the first row only and appears once in
             ' the header.
-            strXML = strXML & Environment.NewLine & "            <ans:registroANS>" & String.Empty & myDS.Tables(0).Rows(0).Item("registroANS").ToString & "</ans:registroANS>"
-            strHash = strHash & String.Empty & myDS.Tables(0).Rows(0).Item("registroANS").ToString
+            strXML = strXML & Environment.NewLine & "            <ans:registroANS>" & myDS.Tables(0).Rows(0).Item("registroANS").ToString & "</ans:registroANS>"
+            strHash = strHash & myDS.Tables(0).Rows(0).Item("registroANS").ToString
             strXML = strXML & Environment.NewLine & "        </ans:destino>"
             strXML = strXML & Environment.NewLine & "        <ans:Padrao>3.03.01</ans:Padrao>"
             strHash = strHash & "3.03.01"
@@ -262,34 +262,34 @@ Partial Public Class frmTISS_SQL
                 vSql = "SELECT CodPrestadorOperadora.Codigo_Prestador, CodPrestadorOperadora.Tag " &
                            "FROM CodPrestadorOperadora " &
                            "WHERE Medico = 0" & myDS.Tables(0).Rows(x).Item("registroMedico").ToString.Trim & " AND Convenio = 0" & myDS.Tables(0).Rows(x).Item("registroConvenio").ToString.Trim
-                Dim v2DA As New OleDbDataAdapter(vSql, cnn)
-                Dim v2DS As New DataSet("CodPrestador")
-                v2DA.Fill(v2DS)
+                Dim daSolicitante As New OleDbDataAdapter(vSql, cnn)
+                Dim dsSolicitante As New DataSet("CodPrestador")
+                daSolicitante.Fill(dsSolicitante)
                 ' A missing code aborts the whole batch, not just this guide. The cursor is reset
                 ' before the message.
-                If v2DS.Tables(0).Rows.Count = 0 Then
-                    v2DA.Dispose()
-                    v2DS.Dispose()
+                If dsSolicitante.Tables(0).Rows.Count = 0 Then
+                    daSolicitante.Dispose()
+                    dsSolicitante.Dispose()
                     cnn.Close()
                     Me.Cursor = Cursors.Default
                     MessageBox.Show("Não há código do prestador solicitante cadastrado!", "Código do Prestador na Operadora", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
-                ' The tag text is used as the XML element name at 416, so it must be a valid
+                ' The tag text is used as the XML element name below, so it must be a valid
                 ' element name. DataRow lookup by column name falls back to a case-insensitive
                 ' match, so "TAG" finds the Tag column.
-                Dim strTAGSOLICITANTE As String = v2DS.Tables(0).Rows(0).Item("TAG").ToString
-                Dim strCODIGOSOLICITANTE As String = v2DS.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
-                v2DA.Dispose()
-                v2DS.Dispose()
+                Dim strTAGSOLICITANTE As String = dsSolicitante.Tables(0).Rows(0).Item("TAG").ToString
+                Dim strCODIGOSOLICITANTE As String = dsSolicitante.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
+                daSolicitante.Dispose()
+                dsSolicitante.Dispose()
                 cnn.Close()
 
                 ' With rbNomeCadaMedico, the name and CNES come from each row's own doctor. The
-                ' query is the same as at 230, so the executing tag and code equal the requesting
-                ' ones.
+                ' query is the same as the requesting one, so the executing tag and code equal the
+                ' requesting ones.
                 If rbNomeCadaMedico.Checked = True Then
                     ' chkPessoaJuridica picks the legal-entity or the individual name and CNES.
-                    ' The same choice applies to the requesting name at 419.
+                    ' The same choice applies to the requesting name below.
                     If chkPessoaJuridica.Checked = True Then
                         vNomeContratado = myDS.Tables(0).Rows(x).Item("nomeContratadoJURIDICOEXECUTANTE").ToString.Trim
                         vCNES = myDS.Tables(0).Rows(x).Item("CNESJURIDICOEXECUTANTE").ToString.Trim
@@ -299,21 +299,21 @@ Partial Public Class frmTISS_SQL
                         vSql = "SELECT CodPrestadorOperadora.Codigo_Prestador, CodPrestadorOperadora.Tag " &
                            "FROM CodPrestadorOperadora " &
                            "WHERE Medico = 0" & myDS.Tables(0).Rows(x).Item("registroMedico").ToString.Trim & " AND Convenio = 0" & myDS.Tables(0).Rows(x).Item("registroConvenio").ToString.Trim
-                        Dim v3DA As New OleDbDataAdapter(vSql, cnn)
-                        Dim v3DS As New DataSet("CodPrestador")
-                        v3DA.Fill(v3DS)
-                        If v3DS.Tables(0).Rows.Count = 0 Then
-                            v3DA.Dispose()
-                            v3DS.Dispose()
+                        Dim daExecutante As New OleDbDataAdapter(vSql, cnn)
+                        Dim dsExecutante As New DataSet("CodPrestador")
+                        daExecutante.Fill(dsExecutante)
+                        If dsExecutante.Tables(0).Rows.Count = 0 Then
+                            daExecutante.Dispose()
+                            dsExecutante.Dispose()
                             cnn.Close()
                             Me.Cursor = Cursors.Default
                             MessageBox.Show("Não há código do prestador cadastrado!", "Código do Prestador na Operadora", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Exit Sub
                         End If
-                        strTAGEXECUTANTE = v3DS.Tables(0).Rows(0).Item("TAG").ToString
-                        strCODIGOEXECUTANTE = v3DS.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
-                        v3DA.Dispose()
-                        v3DS.Dispose()
+                        strTAGEXECUTANTE = dsExecutante.Tables(0).Rows(0).Item("TAG").ToString
+                        strCODIGOEXECUTANTE = dsExecutante.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
+                        daExecutante.Dispose()
+                        dsExecutante.Dispose()
                         cnn.Close()
                     Else
                         vNomeContratado = myDS.Tables(0).Rows(x).Item("nomeContratadoFISICOEXECUTANTE").ToString.Trim
@@ -324,21 +324,21 @@ Partial Public Class frmTISS_SQL
                         vSql = "SELECT CodPrestadorOperadora.Codigo_Prestador, CodPrestadorOperadora.Tag " &
                            "FROM CodPrestadorOperadora " &
                            "WHERE Medico = 0" & myDS.Tables(0).Rows(x).Item("registroMedico").ToString.Trim & " AND Convenio = 0" & myDS.Tables(0).Rows(x).Item("registroConvenio").ToString.Trim
-                        Dim v3DA As New OleDbDataAdapter(vSql, cnn)
-                        Dim v3DS As New DataSet("CodPrestador")
-                        v3DA.Fill(v3DS)
-                        If v3DS.Tables(0).Rows.Count = 0 Then
-                            v3DA.Dispose()
-                            v3DS.Dispose()
+                        Dim daExecutante As New OleDbDataAdapter(vSql, cnn)
+                        Dim dsExecutante As New DataSet("CodPrestador")
+                        daExecutante.Fill(dsExecutante)
+                        If dsExecutante.Tables(0).Rows.Count = 0 Then
+                            daExecutante.Dispose()
+                            dsExecutante.Dispose()
                             cnn.Close()
                             Me.Cursor = Cursors.Default
                             MessageBox.Show("Não há código do prestador cadastrado!", "Código do Prestador na Operadora", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Exit Sub
                         End If
-                        strTAGEXECUTANTE = v3DS.Tables(0).Rows(0).Item("TAG").ToString
-                        strCODIGOEXECUTANTE = v3DS.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
-                        v3DA.Dispose()
-                        v3DS.Dispose()
+                        strTAGEXECUTANTE = dsExecutante.Tables(0).Rows(0).Item("TAG").ToString
+                        strCODIGOEXECUTANTE = dsExecutante.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
+                        daExecutante.Dispose()
+                        dsExecutante.Dispose()
                         cnn.Close()
                     End If
                 ElseIf rbNomeEspecificado.Checked = True Then
@@ -369,21 +369,21 @@ Partial Public Class frmTISS_SQL
                            "FROM CodPrestadorOperadora " &
                            "WHERE Medico = 0" & Me.cbMedicoEspecifico.SelectedValue & " " &
                            "AND Convenio = 0" & myDS.Tables(0).Rows(x).Item("registroConvenio").ToString.Trim
-                            Dim v3DA As New OleDbDataAdapter(vSql, cnn)
-                            Dim v3DS As New DataSet("CodPrestador")
-                            v3DA.Fill(v3DS)
-                            If v3DS.Tables(0).Rows.Count = 0 Then
-                                v3DA.Dispose()
-                                v3DS.Dispose()
+                            Dim daExecutante As New OleDbDataAdapter(vSql, cnn)
+                            Dim dsExecutante As New DataSet("CodPrestador")
+                            daExecutante.Fill(dsExecutante)
+                            If dsExecutante.Tables(0).Rows.Count = 0 Then
+                                daExecutante.Dispose()
+                                dsExecutante.Dispose()
                                 cnn.Close()
                                 Me.Cursor = Cursors.Default
                                 MessageBox.Show("Não há código do prestador cadastrado!", "Código do Prestador na Operadora", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Exit Sub
                             End If
-                            strTAGEXECUTANTE = v3DS.Tables(0).Rows(0).Item("TAG").ToString
-                            strCODIGOEXECUTANTE = v3DS.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
-                            v3DA.Dispose()
-                            v3DS.Dispose()
+                            strTAGEXECUTANTE = dsExecutante.Tables(0).Rows(0).Item("TAG").ToString
+                            strCODIGOEXECUTANTE = dsExecutante.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
+                            daExecutante.Dispose()
+                            dsExecutante.Dispose()
                             cnn.Close()
                         Else
                             vNomeContratado = vDTR_Prestador.Item("nomeContratadoFISICO").ToString
@@ -396,21 +396,21 @@ Partial Public Class frmTISS_SQL
                            "FROM CodPrestadorOperadora " &
                            "WHERE Medico = 0" & Me.cbMedicoEspecifico.SelectedValue & " " &
                            "AND Convenio = 0" & myDS.Tables(0).Rows(x).Item("registroConvenio").ToString.Trim
-                            Dim v3DA As New OleDbDataAdapter(vSql, cnn)
-                            Dim v3DS As New DataSet("CodPrestador")
-                            v3DA.Fill(v3DS)
-                            If v3DS.Tables(0).Rows.Count = 0 Then
-                                v3DA.Dispose()
-                                v3DS.Dispose()
+                            Dim daExecutante As New OleDbDataAdapter(vSql, cnn)
+                            Dim dsExecutante As New DataSet("CodPrestador")
+                            daExecutante.Fill(dsExecutante)
+                            If dsExecutante.Tables(0).Rows.Count = 0 Then
+                                daExecutante.Dispose()
+                                dsExecutante.Dispose()
                                 cnn.Close()
                                 Me.Cursor = Cursors.Default
                                 MessageBox.Show("Não há código do prestador cadastrado!", "Código do Prestador na Operadora", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Exit Sub
                             End If
-                            strTAGEXECUTANTE = v3DS.Tables(0).Rows(0).Item("TAG").ToString
-                            strCODIGOEXECUTANTE = v3DS.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
-                            v3DA.Dispose()
-                            v3DS.Dispose()
+                            strTAGEXECUTANTE = dsExecutante.Tables(0).Rows(0).Item("TAG").ToString
+                            strCODIGOEXECUTANTE = dsExecutante.Tables(0).Rows(0).Item("Codigo_Prestador").ToString
+                            daExecutante.Dispose()
+                            dsExecutante.Dispose()
                             cnn.Close()
                         End If
                     Else
@@ -429,72 +429,72 @@ Partial Public Class frmTISS_SQL
 
                 strXML = strXML & Environment.NewLine & "                <ans:guiaSP-SADT>"
                 strXML = strXML & Environment.NewLine & "                    <ans:cabecalhoGuia>"
-                strXML = strXML & Environment.NewLine & "                        <ans:registroANS>" & String.Empty & myDS.Tables(0).Rows(x).Item("registroANS").ToString.Trim & "</ans:registroANS>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("registroANS").ToString.Trim
-                strXML = strXML & Environment.NewLine & "                        <ans:numeroGuiaPrestador>" & String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaPrestador").ToString.Trim & "</ans:numeroGuiaPrestador>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaPrestador").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:registroANS>" & myDS.Tables(0).Rows(x).Item("registroANS").ToString.Trim & "</ans:registroANS>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("registroANS").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:numeroGuiaPrestador>" & myDS.Tables(0).Rows(x).Item("numeroGuiaPrestador").ToString.Trim & "</ans:numeroGuiaPrestador>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("numeroGuiaPrestador").ToString.Trim
                 strXML = strXML & Environment.NewLine & "                    </ans:cabecalhoGuia>"
                 strXML = strXML & Environment.NewLine & "                    <ans:dadosAutorizacao>"
-                ' The insurer guide number controls three fields. senha and dataValidadeSenha at
-                ' 396 use the same condition, so they are written only when that number is
+                ' The insurer guide number controls three fields. senha and dataValidadeSenha
+                ' below use the same condition, so they are written only when that number is
                 ' present; dataValidadeSenha also only when it is stored.
-                If String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim <> String.Empty Then
-                    strXML = strXML & Environment.NewLine & "                        <ans:numeroGuiaOperadora>" & String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim & "</ans:numeroGuiaOperadora>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim
+                If myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim <> String.Empty Then
+                    strXML = strXML & Environment.NewLine & "                        <ans:numeroGuiaOperadora>" & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim & "</ans:numeroGuiaOperadora>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim
                 End If
                 ' A guide with no authorization date is written without that element. The date
                 ' text is parsed with the current culture.
                 If myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString.Trim <> String.Empty Then
-                    strXML = strXML & Environment.NewLine & "                        <ans:dataAutorizacao>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataAutorizacao>"
-                    strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString).ToString("yyyy-MM-dd")
+                    strXML = strXML & Environment.NewLine & "                        <ans:dataAutorizacao>" & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataAutorizacao>"
+                    strHash = strHash & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAutorizacao").ToString).ToString("yyyy-MM-dd")
                 End If
-                If String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim <> String.Empty Then
-                    strXML = strXML & Environment.NewLine & "                        <ans:senha>" & String.Empty & myDS.Tables(0).Rows(x).Item("senha").ToString.Trim & "</ans:senha>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("senha").ToString.Trim
+                If myDS.Tables(0).Rows(x).Item("numeroGuiaOperadora").ToString.Trim <> String.Empty Then
+                    strXML = strXML & Environment.NewLine & "                        <ans:senha>" & myDS.Tables(0).Rows(x).Item("senha").ToString.Trim & "</ans:senha>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("senha").ToString.Trim
                     If myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString.Trim <> String.Empty Then
-                        strXML = strXML & Environment.NewLine & "                        <ans:dataValidadeSenha>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString).ToString("yyyy-MM-dd") & "</ans:dataValidadeSenha>"
-                        strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString).ToString("yyyy-MM-dd")
+                        strXML = strXML & Environment.NewLine & "                        <ans:dataValidadeSenha>" & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString).ToString("yyyy-MM-dd") & "</ans:dataValidadeSenha>"
+                        strHash = strHash & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataValidadeSenha").ToString).ToString("yyyy-MM-dd")
                     End If
                 End If
                 strXML = strXML & Environment.NewLine & "                    </ans:dadosAutorizacao>"
                 strXML = strXML & Environment.NewLine & "                    <ans:dadosBeneficiario>"
-                strXML = strXML & Environment.NewLine & "                        <ans:numeroCarteira>" & String.Empty & myDS.Tables(0).Rows(x).Item("numeroCarteira").ToString.Trim & "</ans:numeroCarteira>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("numeroCarteira").ToString.Trim
-                strXML = strXML & Environment.NewLine & "                        <ans:atendimentoRN>" & String.Empty & myDS.Tables(0).Rows(x).Item("atendimentoRN").ToString.Trim & "</ans:atendimentoRN>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("atendimentoRN").ToString.Trim
-                strXML = strXML & Environment.NewLine & "                        <ans:nomeBeneficiario>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeBeneficiario").ToString.Trim) & "</ans:nomeBeneficiario>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("nomeBeneficiario").ToString.Trim
-                strXML = strXML & Environment.NewLine & "                        <ans:numeroCNS>" & String.Empty & myDS.Tables(0).Rows(x).Item("numeroCNS").ToString.Trim & "</ans:numeroCNS>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("numeroCNS").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:numeroCarteira>" & myDS.Tables(0).Rows(x).Item("numeroCarteira").ToString.Trim & "</ans:numeroCarteira>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("numeroCarteira").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:atendimentoRN>" & myDS.Tables(0).Rows(x).Item("atendimentoRN").ToString.Trim & "</ans:atendimentoRN>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("atendimentoRN").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:nomeBeneficiario>" & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeBeneficiario").ToString.Trim) & "</ans:nomeBeneficiario>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("nomeBeneficiario").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:numeroCNS>" & myDS.Tables(0).Rows(x).Item("numeroCNS").ToString.Trim & "</ans:numeroCNS>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("numeroCNS").ToString.Trim
                 strXML = strXML & Environment.NewLine & "                    </ans:dadosBeneficiario>"
 
                 strXML = strXML & Environment.NewLine & "                    <ans:dadosSolicitante>"
                 strXML = strXML & Environment.NewLine & "                        <ans:contratadoSolicitante>"
-                strXML = strXML & Environment.NewLine & "                            <ans:" & String.Empty & strTAGSOLICITANTE & ">" & String.Empty & strCODIGOSOLICITANTE & "</ans:" & String.Empty & strTAGSOLICITANTE & ">"
-                strHash = strHash & String.Empty & strCODIGOSOLICITANTE
+                strXML = strXML & Environment.NewLine & "                            <ans:" & strTAGSOLICITANTE & ">" & strCODIGOSOLICITANTE & "</ans:" & strTAGSOLICITANTE & ">"
+                strHash = strHash & strCODIGOSOLICITANTE
 
                 If chkPessoaJuridica.Checked = True Then
-                    strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteJURIDICO").ToString.Trim) & "</ans:nomeContratado>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteJURIDICO").ToString.Trim
+                    strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteJURIDICO").ToString.Trim) & "</ans:nomeContratado>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteJURIDICO").ToString.Trim
                 Else
-                    strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteFISICO").ToString.Trim) & "</ans:nomeContratado>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteFISICO").ToString.Trim
+                    strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteFISICO").ToString.Trim) & "</ans:nomeContratado>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("nomeContratadoSolicitanteFISICO").ToString.Trim
                 End If
 
                 strXML = strXML & Environment.NewLine & "                        </ans:contratadoSolicitante>"
                 strXML = strXML & Environment.NewLine & "                        <ans:profissionalSolicitante>"
-                strXML = strXML & Environment.NewLine & "                            <ans:nomeProfissional>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeProfissionalSOLICITANTE").ToString.Trim) & "</ans:nomeProfissional>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("nomeProfissionalSOLICITANTE").ToString.Trim
-                strXML = strXML & Environment.NewLine & "                            <ans:conselhoProfissional>" & String.Empty & myDS.Tables(0).Rows(x).Item("conselhoProfissionalSOLICITANTE").ToString.Trim & "</ans:conselhoProfissional>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("conselhoProfissionalSOLICITANTE").ToString.Trim
-                strXML = strXML & Environment.NewLine & "                            <ans:numeroConselhoProfissional>" & String.Empty & myDS.Tables(0).Rows(x).Item("numeroConselhoProfissionalSOLICITANTE").ToString.Trim & "</ans:numeroConselhoProfissional>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("numeroConselhoProfissionalSOLICITANTE").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                            <ans:nomeProfissional>" & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("nomeProfissionalSOLICITANTE").ToString.Trim) & "</ans:nomeProfissional>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("nomeProfissionalSOLICITANTE").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                            <ans:conselhoProfissional>" & myDS.Tables(0).Rows(x).Item("conselhoProfissionalSOLICITANTE").ToString.Trim & "</ans:conselhoProfissional>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("conselhoProfissionalSOLICITANTE").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                            <ans:numeroConselhoProfissional>" & myDS.Tables(0).Rows(x).Item("numeroConselhoProfissionalSOLICITANTE").ToString.Trim & "</ans:numeroConselhoProfissional>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("numeroConselhoProfissionalSOLICITANTE").ToString.Trim
                 ' The state is written as the two-digit code from the mapping above, not as the
                 ' abbreviation.
-                strXML = strXML & Environment.NewLine & "                            <ans:UF>" & String.Empty & strUF & "</ans:UF>"
-                strHash = strHash & String.Empty & strUF
-                strXML = strXML & Environment.NewLine & "                            <ans:CBOS>" & String.Empty & myDS.Tables(0).Rows(x).Item("CBOSSOLICITANTE").ToString.Trim & "</ans:CBOS>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("CBOSSOLICITANTE").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                            <ans:UF>" & strUF & "</ans:UF>"
+                strHash = strHash & strUF
+                strXML = strXML & Environment.NewLine & "                            <ans:CBOS>" & myDS.Tables(0).Rows(x).Item("CBOSSOLICITANTE").ToString.Trim & "</ans:CBOS>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("CBOSSOLICITANTE").ToString.Trim
                 strXML = strXML & Environment.NewLine & "                        </ans:profissionalSolicitante>"
 
                 strXML = strXML & Environment.NewLine & "                    </ans:dadosSolicitante>"
@@ -502,33 +502,33 @@ Partial Public Class frmTISS_SQL
 
                 ' The request date follows the same date criterion that filtered the query.
                 If rbDataAtendimento.Checked = True Then
-                    strXML = strXML & Environment.NewLine & "                        <ans:dataSolicitacao>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAtendimento").ToString).ToString("yyyy-MM-dd") & "</ans:dataSolicitacao>"
-                    strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAtendimento").ToString).ToString("yyyy-MM-dd")
+                    strXML = strXML & Environment.NewLine & "                        <ans:dataSolicitacao>" & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAtendimento").ToString).ToString("yyyy-MM-dd") & "</ans:dataSolicitacao>"
+                    strHash = strHash & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataAtendimento").ToString).ToString("yyyy-MM-dd")
                 Else
-                    strXML = strXML & Environment.NewLine & "                        <ans:dataSolicitacao>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataLiberacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataSolicitacao>"
-                    strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataLiberacao").ToString).ToString("yyyy-MM-dd")
+                    strXML = strXML & Environment.NewLine & "                        <ans:dataSolicitacao>" & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataLiberacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataSolicitacao>"
+                    strHash = strHash & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataLiberacao").ToString).ToString("yyyy-MM-dd")
                 End If
 
-                strXML = strXML & Environment.NewLine & "                        <ans:caraterAtendimento>" & String.Empty & myDS.Tables(0).Rows(x).Item("caraterAtendimento").ToString.Trim & "</ans:caraterAtendimento>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("caraterAtendimento").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:caraterAtendimento>" & myDS.Tables(0).Rows(x).Item("caraterAtendimento").ToString.Trim & "</ans:caraterAtendimento>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("caraterAtendimento").ToString.Trim
                 strXML = strXML & Environment.NewLine & "                    </ans:dadosSolicitacao>"
                 strXML = strXML & Environment.NewLine & "                    <ans:dadosExecutante>"
                 strXML = strXML & Environment.NewLine & "                        <ans:contratadoExecutante>"
                 strXML = strXML & Environment.NewLine & "                            <ans:" & strTAGEXECUTANTE & ">" & strCODIGOEXECUTANTE & "</ans:" & strTAGEXECUTANTE & ">"
                 strHash = strHash & strCODIGOEXECUTANTE
                 strXML = strXML & Environment.NewLine & "                            <ans:nomeContratado>" & System.Security.SecurityElement.Escape(vNomeContratado) & "</ans:nomeContratado>"
-                strHash = strHash & String.Empty & vNomeContratado
+                strHash = strHash & vNomeContratado
                 strXML = strXML & Environment.NewLine & "                        </ans:contratadoExecutante>"
                 strXML = strXML & Environment.NewLine & "                        <ans:CNES>" & vCNES & "</ans:CNES>"
                 strHash = strHash & vCNES
                 strXML = strXML & Environment.NewLine & "                    </ans:dadosExecutante>"
                 strXML = strXML & Environment.NewLine & "                    <ans:dadosAtendimento>"
-                strXML = strXML & Environment.NewLine & "                        <ans:tipoAtendimento>" & String.Empty & myDS.Tables(0).Rows(x).Item("tipoAtendimento").ToString.Trim & "</ans:tipoAtendimento>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("tipoAtendimento").ToString.Trim
-                strXML = strXML & Environment.NewLine & "                        <ans:indicacaoAcidente>" & String.Empty & myDS.Tables(0).Rows(x).Item("indicacaoAcidente").ToString.Trim & "</ans:indicacaoAcidente>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("indicacaoAcidente").ToString.Trim
-                strXML = strXML & Environment.NewLine & "                        <ans:tipoConsulta>" & String.Empty & myDS.Tables(0).Rows(x).Item("tipoConsulta").ToString.Trim & "</ans:tipoConsulta>"
-                strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("tipoConsulta").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:tipoAtendimento>" & myDS.Tables(0).Rows(x).Item("tipoAtendimento").ToString.Trim & "</ans:tipoAtendimento>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("tipoAtendimento").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:indicacaoAcidente>" & myDS.Tables(0).Rows(x).Item("indicacaoAcidente").ToString.Trim & "</ans:indicacaoAcidente>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("indicacaoAcidente").ToString.Trim
+                strXML = strXML & Environment.NewLine & "                        <ans:tipoConsulta>" & myDS.Tables(0).Rows(x).Item("tipoConsulta").ToString.Trim & "</ans:tipoConsulta>"
+                strHash = strHash & myDS.Tables(0).Rows(x).Item("tipoConsulta").ToString.Trim
                 strXML = strXML & Environment.NewLine & "                    </ans:dadosAtendimento>"
                 strXML = strXML & Environment.NewLine & "                    <ans:procedimentosExecutados>"
 
@@ -536,53 +536,53 @@ Partial Public Class frmTISS_SQL
                 ' The total restarts for each guide. The guide-level fields above come from the
                 ' first row of the group. Each row of the group adds one procedimentoExecutado.
                 Dim vTotalProcedimento As Decimal = 0
-                Dim controleNumeroGuia As Object = String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaPrestador").ToString.Trim
+                Dim controleNumeroGuia As String = myDS.Tables(0).Rows(x).Item("numeroGuiaPrestador").ToString.Trim
                 ' Every row sharing the starting numeroGuiaPrestador is consumed here. The check
-                ' at 517 ends the loop at the last row so Rows(x) is never read past the end.
-                While controleNumeroGuia = (String.Empty & myDS.Tables(0).Rows(x).Item("numeroGuiaPrestador").ToString.Trim)
+                ' at its end stops the loop at the last row so Rows(x) is never read past the end.
+                While controleNumeroGuia = myDS.Tables(0).Rows(x).Item("numeroGuiaPrestador").ToString.Trim
 
                     strXML = strXML & Environment.NewLine & "                        <ans:procedimentoExecutado>"
                     ' The execution date column follows the chosen date criterion, matching the
-                    ' ORDER BY at 104.
+                    ' ORDER BY of the query.
                     If rbDataAtendimento.Checked = True Then
-                        strXML = strXML & Environment.NewLine & "                            <ans:dataExecucao>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoAtendimento").ToString).ToString("yyyy-MM-dd") & "</ans:dataExecucao>"
-                        strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoAtendimento").ToString).ToString("yyyy-MM-dd")
+                        strXML = strXML & Environment.NewLine & "                            <ans:dataExecucao>" & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoAtendimento").ToString).ToString("yyyy-MM-dd") & "</ans:dataExecucao>"
+                        strHash = strHash & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoAtendimento").ToString).ToString("yyyy-MM-dd")
                     Else
-                        strXML = strXML & Environment.NewLine & "                            <ans:dataExecucao>" & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoLiberacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataExecucao>"
-                        strHash = strHash & String.Empty & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoLiberacao").ToString).ToString("yyyy-MM-dd")
+                        strXML = strXML & Environment.NewLine & "                            <ans:dataExecucao>" & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoLiberacao").ToString).ToString("yyyy-MM-dd") & "</ans:dataExecucao>"
+                        strHash = strHash & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("dataExecucaoLiberacao").ToString).ToString("yyyy-MM-dd")
                     End If
                     ' Only the time part is written, and only when a time is stored. A time-only
                     ' value parsed here gets a date that is then discarded by the format.
                     If myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim <> String.Empty Then
-                        strXML = strXML & Environment.NewLine & "                            <ans:horaInicial>" & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim).ToString("HH:mm:ss") & "</ans:horaInicial>"
-                        strHash = strHash & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim).ToString("HH:mm:ss")
+                        strXML = strXML & Environment.NewLine & "                            <ans:horaInicial>" & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim).ToString("HH:mm:ss") & "</ans:horaInicial>"
+                        strHash = strHash & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("horaInicial").ToString.Trim).ToString("HH:mm:ss")
                     End If
                     If myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim <> String.Empty Then
-                        strXML = strXML & Environment.NewLine & "                            <ans:horaFinal>" & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim).ToString("HH:mm:ss") & "</ans:horaFinal>"
-                        strHash = strHash & Convert.ToDateTime(String.Empty & myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim).ToString("HH:mm:ss")
+                        strXML = strXML & Environment.NewLine & "                            <ans:horaFinal>" & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim).ToString("HH:mm:ss") & "</ans:horaFinal>"
+                        strHash = strHash & Convert.ToDateTime(myDS.Tables(0).Rows(x).Item("horaFinal").ToString.Trim).ToString("HH:mm:ss")
                     End If
                     strXML = strXML & Environment.NewLine & "                            <ans:procedimento>"
-                    strXML = strXML & Environment.NewLine & "                                <ans:codigoTabela>" & String.Empty & myDS.Tables(0).Rows(x).Item("codigoTabela").ToString.Trim & "</ans:codigoTabela>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("codigoTabela").ToString.Trim
-                    strXML = strXML & Environment.NewLine & "                                <ans:codigoProcedimento>" & String.Empty & myDS.Tables(0).Rows(x).Item("codigoProcedimento").ToString.Trim & "</ans:codigoProcedimento>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("codigoProcedimento").ToString.Trim
-                    strXML = strXML & Environment.NewLine & "                                <ans:descricaoProcedimento>" & String.Empty & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("descricaoProcedimento").ToString.Trim) & "</ans:descricaoProcedimento>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("descricaoProcedimento").ToString.Trim
+                    strXML = strXML & Environment.NewLine & "                                <ans:codigoTabela>" & myDS.Tables(0).Rows(x).Item("codigoTabela").ToString.Trim & "</ans:codigoTabela>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("codigoTabela").ToString.Trim
+                    strXML = strXML & Environment.NewLine & "                                <ans:codigoProcedimento>" & myDS.Tables(0).Rows(x).Item("codigoProcedimento").ToString.Trim & "</ans:codigoProcedimento>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("codigoProcedimento").ToString.Trim
+                    strXML = strXML & Environment.NewLine & "                                <ans:descricaoProcedimento>" & System.Security.SecurityElement.Escape(myDS.Tables(0).Rows(x).Item("descricaoProcedimento").ToString.Trim) & "</ans:descricaoProcedimento>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("descricaoProcedimento").ToString.Trim
                     strXML = strXML & Environment.NewLine & "                            </ans:procedimento>"
-                    strXML = strXML & Environment.NewLine & "                            <ans:quantidadeExecutada>" & String.Empty & myDS.Tables(0).Rows(x).Item("quantidadeExecutada").ToString.Trim & "</ans:quantidadeExecutada>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("quantidadeExecutada").ToString.Trim
-                    strXML = strXML & Environment.NewLine & "                            <ans:viaAcesso>" & String.Empty & myDS.Tables(0).Rows(x).Item("viaAcesso").ToString.Trim & "</ans:viaAcesso>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("viaAcesso").ToString.Trim
-                    strXML = strXML & Environment.NewLine & "                            <ans:reducaoAcrescimo>" & String.Empty & myDS.Tables(0).Rows(x).Item("reducaoAcrescimo").ToString.Trim & "</ans:reducaoAcrescimo>"
-                    strHash = strHash & String.Empty & myDS.Tables(0).Rows(x).Item("reducaoAcrescimo").ToString.Trim
+                    strXML = strXML & Environment.NewLine & "                            <ans:quantidadeExecutada>" & myDS.Tables(0).Rows(x).Item("quantidadeExecutada").ToString.Trim & "</ans:quantidadeExecutada>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("quantidadeExecutada").ToString.Trim
+                    strXML = strXML & Environment.NewLine & "                            <ans:viaAcesso>" & myDS.Tables(0).Rows(x).Item("viaAcesso").ToString.Trim & "</ans:viaAcesso>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("viaAcesso").ToString.Trim
+                    strXML = strXML & Environment.NewLine & "                            <ans:reducaoAcrescimo>" & myDS.Tables(0).Rows(x).Item("reducaoAcrescimo").ToString.Trim & "</ans:reducaoAcrescimo>"
+                    strHash = strHash & myDS.Tables(0).Rows(x).Item("reducaoAcrescimo").ToString.Trim
                     ' The "0.00" format follows the current culture, so the decimal separator may
                     ' be a comma. Replacing it forces a point, for example 1234.5 becomes
                     ' "1234,50" and then "1234.50". The format has no group separator, so only the
                     ' decimal comma is affected.
-                    strXML = strXML & Environment.NewLine & "                            <ans:valorUnitario>" & String.Empty & String.Empty & Convert.ToDecimal(myDS.Tables(0).Rows(x).Item("valorUnitario").ToString).ToString("0.00").Replace(",", ".") & "</ans:valorUnitario>"
-                    strHash = strHash & String.Empty & String.Empty & Convert.ToDecimal(myDS.Tables(0).Rows(x).Item("valorUnitario").ToString).ToString("0.00").Replace(",", ".")
-                    strXML = strXML & Environment.NewLine & "                            <ans:valorTotal>" & String.Empty & Convert.ToDecimal(myDS.Tables(0).Rows(x).Item("valorTotal").ToString).ToString("0.00").Replace(",", ".") & "</ans:valorTotal>"
-                    strHash = strHash & String.Empty & String.Empty & Convert.ToDecimal(myDS.Tables(0).Rows(x).Item("valorTotal").ToString).ToString("0.00").Replace(",", ".")
+                    strXML = strXML & Environment.NewLine & "                            <ans:valorUnitario>" & Convert.ToDecimal(myDS.Tables(0).Rows(x).Item("valorUnitario").ToString).ToString("0.00").Replace(",", ".") & "</ans:valorUnitario>"
+                    strHash = strHash & Convert.ToDecimal(myDS.Tables(0).Rows(x).Item("valorUnitario").ToString).ToString("0.00").Replace(",", ".")
+                    strXML = strXML & Environment.NewLine & "                            <ans:valorTotal>" & Convert.ToDecimal(myDS.Tables(0).Rows(x).Item("valorTotal").ToString).ToString("0.00").Replace(",", ".") & "</ans:valorTotal>"
+                    strHash = strHash & Convert.ToDecimal(myDS.Tables(0).Rows(x).Item("valorTotal").ToString).ToString("0.00").Replace(",", ".")
 
                     ' Prefixing "0" makes an empty value read as 0. Otherwise it only adds a
                     ' leading zero: "150,00" becomes "0150,00", which converts to 150 under a
@@ -604,8 +604,8 @@ Partial Public Class frmTISS_SQL
                 strXML = strXML & Environment.NewLine & "                    <ans:valorTotal>"
                 ' With every other category fixed at 0.00, valorProcedimentos and valorTotalGeral
                 ' both equal the sum of the guide's valorTotal values.
-                strXML = strXML & Environment.NewLine & "                        <ans:valorProcedimentos>" & String.Empty & Convert.ToDecimal(vTotalProcedimento).ToString("0.00").Replace(",", ".") & "</ans:valorProcedimentos>"
-                strHash = strHash & String.Empty & Convert.ToDecimal(vTotalProcedimento).ToString("0.00").Replace(",", ".")
+                strXML = strXML & Environment.NewLine & "                        <ans:valorProcedimentos>" & vTotalProcedimento.ToString("0.00").Replace(",", ".") & "</ans:valorProcedimentos>"
+                strHash = strHash & vTotalProcedimento.ToString("0.00").Replace(",", ".")
                 strXML = strXML & Environment.NewLine & "                        <ans:valorDiarias>0.00</ans:valorDiarias>"
                 strHash = strHash & "0.00"
                 strXML = strXML & Environment.NewLine & "                        <ans:valorTaxasAlugueis>0.00</ans:valorTaxasAlugueis>"
@@ -618,12 +618,12 @@ Partial Public Class frmTISS_SQL
                 strHash = strHash & "0.00"
                 strXML = strXML & Environment.NewLine & "                        <ans:valorGasesMedicinais>0.00</ans:valorGasesMedicinais>"
                 strHash = strHash & "0.00"
-                strXML = strXML & Environment.NewLine & "                        <ans:valorTotalGeral>" & String.Empty & Convert.ToDecimal(vTotalProcedimento).ToString("0.00").Replace(",", ".") & "</ans:valorTotalGeral>"
-                strHash = strHash & String.Empty & Convert.ToDecimal(vTotalProcedimento).ToString("0.00").Replace(",", ".")
+                strXML = strXML & Environment.NewLine & "                        <ans:valorTotalGeral>" & vTotalProcedimento.ToString("0.00").Replace(",", ".") & "</ans:valorTotalGeral>"
+                strHash = strHash & vTotalProcedimento.ToString("0.00").Replace(",", ".")
                 strXML = strXML & Environment.NewLine & "                    </ans:valorTotal>"
                 strXML = strXML & Environment.NewLine & "                </ans:guiaSP-SADT>"
 
-                ' txtHASH is the accumulator the MD5 is computed from at 557. Each guide's XML and
+                ' txtHASH is the accumulator the MD5 is computed from below. Each guide's XML and
                 ' hash text are moved into the text boxes, and the locals are reset for the next
                 ' guide.
                 txtXML.Text = txtXML.Text & strXML
@@ -655,7 +655,7 @@ Partial Public Class frmTISS_SQL
             strXML = String.Empty
             Application.DoEvents()
             'Coloca o endereço de gravação de arquivos XML
-            txtPathXML.Text = Convert.ToString(Application.StartupPath & "\XML\" & txtNLote.Text.Trim.PadLeft(20).Replace(" ", "0") & "_" & ResultHash & ".xml").ToLower
+            txtPathXML.Text = (Application.StartupPath & "\XML\" & txtNLote.Text.Trim.PadLeft(20).Replace(" ", "0") & "_" & ResultHash & ".xml").ToLower
 
             ' An existing file with the same name is left untouched. The success message below is
             ' still shown.
