@@ -12,7 +12,7 @@ Partial Public Class frmTISS_SQL
         Try
             ' Holds the Registro of the TISS row written below; every link row of this batch
             ' points to it.
-            Dim Valor As Integer = 0
+            Dim Reg_TISS As Integer = 0
             Dim vSolicitante As String
             Dim vDataUtilizada As String
 
@@ -72,14 +72,14 @@ Partial Public Class frmTISS_SQL
             Dim dr As OleDbDataReader = cmdTISSSelect.ExecuteReader
 
             dr.Read()
-            Valor = dr.Item("REG")
+            Reg_TISS = dr.Item("REG")
 
             dr.Close()
             cmdTISSSelect.Dispose()
 
 
-            ' One link row is written per checked item, all tied to Valor. If nothing is checked,
-            ' no links are written.
+            ' One link row is written per checked item, all tied to Reg_TISS. If nothing is
+            ' checked, no links are written.
             For Each Medico As DataRowView In clstMedicos.CheckedItems
                 vSql = "INSERT INTO medicosTISS (registroMedico, nomeMedico, registroTISS) " & vbNewLine & _
                        "SELECT ?, ?, ?;"
@@ -87,7 +87,7 @@ Partial Public Class frmTISS_SQL
                 cmdTISSInsert = New OleDbCommand(vSql, cnnTISS)
                 cmdTISSInsert.Parameters.AddWithValue("@registroMedico", Medico.Item("CONTADOR").ToString)
                 cmdTISSInsert.Parameters.AddWithValue("@nomeMedico", Medico.Item("NOME").ToString)
-                cmdTISSInsert.Parameters.AddWithValue("@registroTISS", Valor.ToString)
+                cmdTISSInsert.Parameters.AddWithValue("@registroTISS", Reg_TISS.ToString)
                 cmdTISSInsert.ExecuteNonQuery()
                 cmdTISSInsert.Dispose()
             Next
@@ -99,7 +99,7 @@ Partial Public Class frmTISS_SQL
                 cmdTISSInsert = New OleDbCommand(vSql, cnnTISS)
                 cmdTISSInsert.Parameters.AddWithValue("@registroConvenio", Convenio.Item("REGISTRO").ToString)
                 cmdTISSInsert.Parameters.AddWithValue("@nomeConvenio", Convenio.Item("NOME").ToString)
-                cmdTISSInsert.Parameters.AddWithValue("@registroTISS", Valor.ToString)
+                cmdTISSInsert.Parameters.AddWithValue("@registroTISS", Reg_TISS.ToString)
                 cmdTISSInsert.ExecuteNonQuery()
                 cmdTISSInsert.Dispose()
             Next
@@ -111,7 +111,7 @@ Partial Public Class frmTISS_SQL
                 cmdTISSInsert = New OleDbCommand(vSql, cnnTISS)
                 cmdTISSInsert.Parameters.AddWithValue("@registroProcedimento", Proc.Item("REGISTRO").ToString)
                 cmdTISSInsert.Parameters.AddWithValue("@nomeProcedimento", Proc.Item("NOME").ToString)
-                cmdTISSInsert.Parameters.AddWithValue("@registroTISS", Valor.ToString)
+                cmdTISSInsert.Parameters.AddWithValue("@registroTISS", Reg_TISS.ToString)
                 cmdTISSInsert.ExecuteNonQuery()
                 cmdTISSInsert.Dispose()
             Next

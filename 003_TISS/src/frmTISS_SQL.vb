@@ -372,7 +372,7 @@ Partial Public Class frmTISS_SQL
             ' MAX(lote) is NULL while the TISS table has no rows, so the value reads as an empty
             ' string and numbering starts at 1. Otherwise it is the highest stored lote plus one,
             ' e.g. 41 gives 42.
-            If String.Empty & dsLote.Tables(0).Rows(0).Item("NLote").ToString = String.Empty Then
+            If dsLote.Tables(0).Rows(0).Item("NLote").ToString = String.Empty Then
                 txtNLote.Text = "1"
             Else
                 txtNLote.Text = dsLote.Tables(0).Rows(0).Item("NLote").ToString
@@ -405,7 +405,6 @@ Partial Public Class frmTISS_SQL
                 ' under its full folder path.
                 zFile.AddFile(txtPathXML.Text, String.Empty)
                 zFile.Save(txtPathXML.Text.Replace(".xml", ".zip"))
-                zFile.Dispose()
             End Using
 
             Cursor = Cursors.Default
