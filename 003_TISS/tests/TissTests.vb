@@ -105,7 +105,7 @@ Public Class TissTests
     End Function
 
     <Fact>
-    Public Sub T1_StartFillsTheListsFromTheDatabase()
+    Public Sub StartFillsTheListsFromTheDatabase()
         Consult("INSERT INTO Medicos (contador, nome, flag, inativo) VALUES (?, ?, ?, ?), (?, ?, ?, ?)", 3, "Aline Inativa", "MED", 1, 4, "Agenda Geral", "AGEN", 0)
         Consult("INSERT INTO Convenios (registro, nome, inativo) VALUES (?, ?, ?)", 3, "Antigo", 1)
         Abrir()
@@ -120,7 +120,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T2_LoginChecksTheEncodedPair()
+    Public Sub LoginChecksTheEncodedPair()
         Dim login As frmLoginInicial = Nothing
         Abrir(Sub(l) login = l, Par("admin", "errada"), Par("admin", "tiss123"))
         Assert.Equal({"Acesso Recusado: Usuário e/ou senha inválido(s)!"}, dialogos.Messages)
@@ -133,7 +133,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T2_ABlankFieldTakesTheFocusAndIsNotCounted()
+    Public Sub ABlankFieldTakesTheFocusAndIsNotCounted()
         Dim foco As New List(Of String)
         Dim tentativas As Object = Nothing
         Abrir(Par("admin", ""), Sub(l) foco.Add(l.ActiveControl.Name), Par(" ", "tiss123"), Sub(l) foco.Add(l.ActiveControl.Name),
@@ -149,7 +149,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T3_TheLotIsTheNextAfterTheHighest()
+    Public Sub TheLotIsTheNextAfterTheHighest()
         Abrir()
         Assert.Equal("1", frm.txtNLote.Text)
         Tiss("INSERT INTO TISS (lote) VALUES (?), (?)", 41, 7)
@@ -158,7 +158,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T4_GuiaConsultaXml()
+    Public Sub GuiaConsultaXml()
         Abrir()
         Dim xml As XDocument = GerarConsultas()
         Dim hash As String = HashDosValores(xml)
@@ -177,7 +177,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T5_GuiaSPSADTGroupsTheRowsIntoGuides()
+    Public Sub GuiaSPSADTGroupsTheRowsIntoGuides()
         ' Guide 1004 has no authorization date nor times; guide 1003 an operator number with no
         ' password validity date.
         Consult("UPDATE Itens_recepcao SET data_Autorizacao = NULL, hora_Inicial = NULL, hora_Final = NULL WHERE registro = ?", 5)
@@ -201,7 +201,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T6_CompressesTheXmlBesideIt()
+    Public Sub CompressesTheXmlBesideIt()
         Abrir()
         GerarConsultas()
         frm.btnCompactarArquivoXML.PerformClick()
@@ -217,7 +217,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T7_CopiesThePathToTheClipboard()
+    Public Sub CopiesThePathToTheClipboard()
         Abrir()
         GerarConsultas()
         dialogos.Answer = DialogResult.Yes
@@ -232,7 +232,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T8_OpensTheXmlFolder()
+    Public Sub OpensTheXmlFolder()
         Dim log As String = Path.Combine(pasta, "opener.log")
         File.Delete(log)
         Environment.SetEnvironmentVariable("OPENER_LOG", log)
@@ -249,7 +249,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T9_SavesTheSubmission()
+    Public Sub SavesTheSubmission()
         Abrir()
         GerarConsultas()
         frm.btnSalvarEnvio.PerformClick()
@@ -270,7 +270,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T9_TheSentFilterPicksAndStampsTheUnsentOrTheSentItems()
+    Public Sub TheSentFilterPicksAndStampsTheUnsentOrTheSentItems()
         ' Item 1 (guide 1001) and item 5 (guide 1004) were sent.
         Consult("UPDATE Itens_recepcao SET enviado = ? WHERE registro IN (?, ?)", "2026-12-05", 1, 5)
         Abrir()
@@ -290,7 +290,7 @@ Public Class TissTests
     End Sub
 
     <Fact>
-    Public Sub T10_CancelDeletesTheFilesAndFecharCloses()
+    Public Sub CancelDeletesTheFilesAndFecharCloses()
         Abrir()
         GerarConsultas()
         frm.btnCompactarArquivoXML.PerformClick()
